@@ -1,6 +1,11 @@
 Imports VSDSupport
 
 Public Class FXGEN
+    <STAThread()>
+    Shared Sub Main()
+        Call New FXGEN().init()
+    End Sub
+
     ''' <summary>
     ''' Shows the splash, then creates every shared global before frm_Main is built, because forms
     ''' read them (the export form uses messages and currentLibrary).
