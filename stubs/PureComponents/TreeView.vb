@@ -62,9 +62,11 @@ Namespace PureComponents.TreeView
             End Get
         End Property
 
+        ' Nothing once the selected node has left the tree (removed, or the tree cleared).
         Public Shadows Property SelectedNode As Node
             Get
-                Return CType(MyBase.SelectedNode, Node)
+                Dim n As Node = CType(MyBase.SelectedNode, Node)
+                Return If(n IsNot Nothing AndAlso n.TreeView Is Me, n, Nothing)
             End Get
             Set(value As Node)
                 MyBase.SelectedNode = value
