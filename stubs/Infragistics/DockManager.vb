@@ -172,7 +172,12 @@ Namespace Infragistics.Win.UltraWinDock
                 Else
                     AddSplitPanes(box, shown)
                 End If
-                AddHandler box.Resize, Sub() area.Size = box.Size
+                ' Only the size across the side is the area's own (a dragged splitter).
+                If side = DockStyle.Left OrElse side = DockStyle.Right Then
+                    AddHandler box.Resize, Sub() area.Size = New Size(box.Width, area.Size.Height)
+                Else
+                    AddHandler box.Resize, Sub() area.Size = New Size(area.Size.Width, box.Height)
+                End If
                 host.Controls.Add(box)
                 box.BringToFront()
                 Dim bar As New Splitter With {.Tag = Me, .Dock = side}
@@ -211,7 +216,7 @@ Namespace Infragistics.Win.UltraWinDock
                 section.Controls.Add(pane.Control)
                 section.Controls.Add(caption)
                 pane.TextShownBy = caption
-                If section.Dock = DockStyle.Top Then AddHandler section.Resize, Sub() pane.Size = section.Size
+                If section.Dock = DockStyle.Top Then AddHandler section.Resize, Sub() pane.Size = New Size(pane.Size.Width, section.Height)
                 box.Controls.Add(section)
                 section.BringToFront()
                 If i < shown.Count - 1 Then

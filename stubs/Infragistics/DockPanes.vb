@@ -43,6 +43,16 @@ Namespace Infragistics.Win.UltraWinDock
         Public Property TabAreaAppearance As Appearance
     End Class
 
+    Public Class PanesCollection
+        Inherits Collection(Of DockablePaneBase)
+
+        Public Sub AddRange(panes As DockablePaneBase())
+            For Each pane In panes
+                Add(pane)
+            Next
+        End Sub
+    End Class
+
     Public MustInherit Class DockablePaneBase
         Private paneText As String
         ' The tab page or caption label currently showing the text, if any.
@@ -72,7 +82,7 @@ Namespace Infragistics.Win.UltraWinDock
         End Sub
 
         Public Property ChildPaneStyle As ChildPaneStyle
-        Public ReadOnly Property Panes As New Collection(Of DockablePaneBase)
+        Public ReadOnly Property Panes As New PanesCollection
         ' Index in Panes of the tab in front.
         Public Property SelectedTabIndex As Integer
         Public ReadOnly Property DefaultPaneSettings As New PaneSettings
