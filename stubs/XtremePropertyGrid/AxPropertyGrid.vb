@@ -240,7 +240,7 @@ Namespace AxXtremePropertyGrid
                     AddHandler check.Click, Sub() CommitEdit(check)
                     Return check
                 Case PropertyItemType.xtpItemTypeColor
-                    Dim button As New Button With {.BackColor = ToColor(item.Value), .FlatStyle = FlatStyle.Flat, .Text = DisplayText(item)}
+                    Dim button As New Button With {.BackColor = ToColor(item.Value), .Text = DisplayText(item)}
                     button.ForeColor = If(button.BackColor.GetBrightness() < 0.5, Color.White, Color.Black)
                     AddHandler button.Click, Sub() PickColor(button)
                     Return button
