@@ -25,9 +25,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         ImageAndText
     End Enum
 
-    Public Delegate Sub ToolClickEventHandler(ByVal sender As Object, ByVal e As ToolClickEventArgs)
-    Public Delegate Sub ToolDropdownEventHandler(ByVal sender As Object, ByVal e As ToolDropdownEventArgs)
-
     Public Class ToolClickEventArgs
         Inherits EventArgs
         Public ReadOnly Property Tool As ToolBase
@@ -55,8 +52,8 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         Private _container As Control
 
-        Public Event ToolClick As ToolClickEventHandler
-        Public Event AfterToolCloseup As ToolDropdownEventHandler
+        Public Event ToolClick As EventHandler(Of ToolClickEventArgs)
+        Public Event AfterToolCloseup As EventHandler(Of ToolDropdownEventArgs)
 
         Public Sub New()
             Toolbars = New UltraToolbarsCollection(Me)
@@ -129,7 +126,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         Friend Sub PlaceStrips()
             If _container Is Nothing Then Return
             For i = Toolbars.Count - 1 To 0 Step -1
-                Dim s = Toolbars(i).StripIfAny
+                Dim s = Toolbars(i).Made
                 If s IsNot Nothing Then _container.Controls.SetChildIndex(s, _container.Controls.Count - 1)
             Next
         End Sub
@@ -164,13 +161,14 @@ Namespace Infragistics.Win.UltraWinToolbars
     End Class
 
     Public Class UltraToolbar
-        Private ReadOnly _manager As UltraToolbarsManager
-        Private _strip As ToolStrip
+        Friend ReadOnly Manager As UltraToolbarsManager
+        ' The strip, once made.
+        Friend Made As ToolStrip
         Private _visible As Boolean = True
 
         Friend Sub New(ByVal key As String, ByVal manager As UltraToolbarsManager)
             Me.Key = key
-            _manager = manager
+            Me.Manager = manager
             Tools = New ToolsCollection(Me)
         End Sub
 
@@ -189,32 +187,20 @@ Namespace Infragistics.Win.UltraWinToolbars
             End Set
         End Property
 
-        Friend ReadOnly Property Manager As UltraToolbarsManager
-            Get
-                Return _manager
-            End Get
-        End Property
-
-        Friend ReadOnly Property StripIfAny As ToolStrip
-            Get
-                Return _strip
-            End Get
-        End Property
-
         ' The strip is made on first use, as a MenuStrip or a ToolStrip, and docked in the container.
         Friend ReadOnly Property Strip As ToolStrip
             Get
-                If _strip Is Nothing Then
-                    _strip = If(IsMainMenuBar, New MenuStrip, New ToolStrip)
-                    _strip.Visible = _visible
-                    Dim host = _manager.DockWithinContainer
+                If Made Is Nothing Then
+                    Made = If(IsMainMenuBar, New MenuStrip, New ToolStrip)
+                    Made.Visible = _visible
+                    Dim host = Manager.DockWithinContainer
                     If host IsNot Nothing Then
-                        host.Controls.Add(_strip)
-                        If IsMainMenuBar AndAlso TypeOf host Is Form Then DirectCast(host, Form).MainMenuStrip = DirectCast(_strip, MenuStrip)
-                        _manager.PlaceStrips()
+                        host.Controls.Add(Made)
+                        If IsMainMenuBar AndAlso TypeOf host Is Form Then DirectCast(host, Form).MainMenuStrip = DirectCast(Made, MenuStrip)
+                        Manager.PlaceStrips()
                     End If
                 End If
-                Return _strip
+                Return Made
             End Get
         End Property
     End Class
@@ -284,8 +270,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Private _caption As String = ""
         Private _enabled As Boolean = True
         Private _visible As Boolean = True
-        Private _shortcut As Shortcut
-        Private _toolTipText As String = ""
 
         Friend Sub New(ByVal tool As ToolBase)
             _tool = tool
@@ -293,6 +277,9 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         Public ReadOnly Property AppearancesSmall As New ToolAppearances
         Public Property DisplayStyle As ToolDisplayStyle
+        ' Shortcut and tooltip are set before the tool is shown, and read when its items refresh.
+        Public Property Shortcut As Shortcut
+        Public Property ToolTipText As String = ""
 
         Public Property Caption As String
             Get
@@ -324,26 +311,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             End Set
         End Property
 
-        Public Property Shortcut As Shortcut
-            Get
-                Return _shortcut
-            End Get
-            Set(ByVal value As Shortcut)
-                _shortcut = value
-                Refresh()
-            End Set
-        End Property
-
-        Public Property ToolTipText As String
-            Get
-                Return _toolTipText
-            End Get
-            Set(ByVal value As String)
-                _toolTipText = value
-                Refresh()
-            End Set
-        End Property
-
         Private Sub Refresh()
             For Each inst In _tool.Instances
                 inst.Refresh()
@@ -354,7 +321,6 @@ Namespace Infragistics.Win.UltraWinToolbars
     ' Properties of one placement of a tool.
     Public Class InstanceProps
         Private ReadOnly _tool As ToolBase
-        Private _visible As DefaultableBoolean
         Private _isFirstInGroup As Boolean
 
         Friend Sub New(ByVal tool As ToolBase)
@@ -363,16 +329,8 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         Public ReadOnly Property AppearancesSmall As New ToolAppearances
         Public Property Caption As String
-
+        ' Default defers to SharedProps.Visible.
         Public Property Visible As DefaultableBoolean
-            Get
-                Return _visible
-            End Get
-            Set(ByVal value As DefaultableBoolean)
-                _visible = value
-                _tool.Refresh()
-            End Set
-        End Property
 
         ' True puts a separator before the tool.
         Public Property IsFirstInGroup As Boolean
