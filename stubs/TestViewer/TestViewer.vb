@@ -85,17 +85,18 @@ Namespace TestViewer
                     "Duration: " & params.duration & " ms" & vbLf & "Colours: " & params.colorString
             End If
             Using brush As New SolidBrush(ForeColor)
-                e.Graphics.DrawString(info, Font, brush, 4, 4)
+                e.Graphics.DrawString(info, Font, brush, New RectangleF(4, 4, Width - 8, Height - 8))
             End Using
             If params Is Nothing OrElse params.colorString Is Nothing Then Return
             ' One swatch per colour under the text.
-            Dim top As Integer = 8 + CInt(e.Graphics.MeasureString(info, Font, Width).Height)
+            Dim top As Integer = 8 + CInt(e.Graphics.MeasureString(info, Font, Width - 8).Height)
             Dim parts As String() = params.colorString.Split("-"c)
             For i As Integer = 0 To parts.Length - 1
                 Dim rgb As Integer
                 If Integer.TryParse(parts(i), Globalization.NumberStyles.HexNumber, Nothing, rgb) Then
                     Using brush As New SolidBrush(Color.FromArgb(rgb Or &HFF000000))
                         e.Graphics.FillRectangle(brush, 4 + (i Mod 8) * 18, top + (i \ 8) * 18, 16, 16)
+                        e.Graphics.DrawRectangle(Pens.Gray, 4 + (i Mod 8) * 18, top + (i \ 8) * 18, 16, 16)
                     End Using
                 End If
             Next
