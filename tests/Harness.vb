@@ -1,0 +1,157 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts FXGEN once as its user does, through FXGEN.init on an STA thread, and runs each test's
+''' steps on that same UI thread.
+''' </summary>
+Public Module Program
+    Private ui As Thread
+    Private invoker As Control
+    Private ReadOnly started As New ManualResetEvent(False)
+    Private ReadOnly gate As New Object
+
+    Public Sub Start()
+        SyncLock gate
+            If ui Is Nothing Then
+                ui = New Thread(AddressOf UiMain)
+                ui.SetApartmentState(ApartmentState.STA)
+                ui.IsBackground = True
+                ui.Start()
+            End If
+        End SyncLock
+        started.WaitOne()
+    End Sub
+
+    Private Sub UiMain()
+        ' visual.cfg is read from the current folder, the program's own when the user starts it.
+        Directory.SetCurrentDirectory(AppDomain.CurrentDomain.BaseDirectory)
+        invoker = New Control
+        invoker.CreateControl()
+        Dialogs.Install()
+        Call New Global.FXGEN.FXGEN().init()
+        started.Set()
+        Application.Run()
+    End Sub
+
+    ''' <summary>Runs the steps on the UI thread; an exception there fails the test.</summary>
+    Public Sub Run(steps As Action)
+        Start()
+        Dim err As Exception = Nothing
+        invoker.Invoke(New MethodInvoker(Sub()
+                                             Try
+                                                 steps()
+                                             Catch ex As Exception
+                                                 err = ex
+                                             End Try
+                                         End Sub))
+        If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
+    End Sub
+
+    Public ReadOnly Property Main As Global.FXGEN.frm_Main
+        Get
+            Return Global.FXGEN.globals.frmMain
+        End Get
+    End Property
+
+    ''' <summary>A new empty folder for a test's files.</summary>
+    Public Function NewFolder() As String
+        Return Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "fxgen-" & Guid.NewGuid().ToString("N"))).FullName
+    End Function
+
+    ''' <summary>Lets queued window messages run, as the user's pause between two steps does.</summary>
+    Public Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+End Module
+
+''' <summary>
+''' Answers the modal dialogs the program opens, as a user would: a message box's button, a file
+''' or folder dialog's name, an input box's text, or any other step given for a dialog. Answers
+''' are taken in the order queued; a message box with no answer queued gets OK (else its first
+''' button). Every message box and input box seen is logged as "title: text".
+''' </summary>
+Public Module Dialogs
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly answers As New Queue(Of Func(Of Form, Boolean))
+    Private WithEvents ticker As Windows.Forms.Timer
+    Private busy As Boolean
+
+    Friend Sub Install()
+        ticker = New Windows.Forms.Timer With {.Interval = 50}
+        ticker.Start()
+    End Sub
+
+    ''' <summary>Queues the caption of the button to press on the next message box.</summary>
+    Public Sub Press(button As String)
+        answers.Enqueue(Function(f) Click(f, button))
+    End Sub
+
+    ''' <summary>Queues the file name(s) to give the next file dialog (quoted names for several).</summary>
+    Public Sub GiveFile(name As String)
+        answers.Enqueue(Function(f)
+                            Dim box = f.Controls.OfType(Of ComboBox)().First()
+                            box.Text = name
+                            Return Click(f, "Open") OrElse Click(f, "Save")
+                        End Function)
+    End Sub
+
+    ''' <summary>Queues the folder to choose in the next folder dialog.</summary>
+    Public Sub GiveFolder(folder As String)
+        answers.Enqueue(Function(f)
+                            Dim tree = f.Controls.OfType(Of TreeView)().First()
+                            tree.GetType().GetProperty("SelectedPath").SetValue(tree, folder)
+                            Return Click(f, "OK")
+                        End Function)
+    End Sub
+
+    ''' <summary>Queues the text to type into the next input box.</summary>
+    Public Sub Type(text As String)
+        answers.Enqueue(Function(f)
+                            f.Controls.OfType(Of TextBox)().First().Text = text
+                            Return Click(f, "OK")
+                        End Function)
+    End Sub
+
+    ''' <summary>Queues any other step to take on the next dialog (the program's own forms).</summary>
+    Public Sub Handle(answer As Func(Of Form, Boolean))
+        answers.Enqueue(answer)
+    End Sub
+
+    ''' <summary>Forgets what was seen and any answer left unused.</summary>
+    Public Sub Reset()
+        Seen.Clear()
+        answers.Clear()
+    End Sub
+
+    Public Function Click(f As Control, caption As String) As Boolean
+        Dim b = f.Controls.OfType(Of ButtonBase)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = caption)
+        If b Is Nothing Then Return False
+        b.PerformClick()
+        Return True
+    End Function
+
+    Private Sub Tick(sender As Object, e As EventArgs) Handles ticker.Tick
+        If busy Then Return
+        Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not TypeOf f Is Global.FXGEN.frm_Main)
+        If dialog Is Nothing Then Return
+        busy = True
+        Try
+            Dim text = TryCast(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(dialog), String)
+            If text Is Nothing AndAlso dialog.Controls.OfType(Of TextBox)().Any() Then text = String.Join(" ", dialog.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+            If text IsNot Nothing Then Seen.Add(dialog.Text & ": " & text)
+            If answers.Count > 0 Then
+                answers.Dequeue()(dialog)
+            ElseIf Not Click(dialog, "OK") Then
+                dialog.Controls.OfType(Of ButtonBase)().FirstOrDefault()?.PerformClick()
+            End If
+        Finally
+            busy = False
+        End Try
+    End Sub
+End Module
