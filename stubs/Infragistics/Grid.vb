@@ -41,8 +41,6 @@ Namespace Infragistics.Win.UltraWinGrid
             DisplayLayout = New UltraGridLayout(Me)
             Controls.Add(View)
             AddHandler View.CellValueChanged, AddressOf ViewCellValueChanged
-            AddHandler View.CellLeave, AddressOf ViewCellLeave
-            AddHandler View.RowLeave, AddressOf ViewRowLeave
             AddHandler View.CurrentCellChanged, AddressOf ViewCurrentCellChanged
             AddHandler View.EditingControlShowing, AddressOf ViewEditingControlShowing
             AddHandler View.KeyDown, AddressOf ForwardKeyDown
@@ -406,12 +404,14 @@ Namespace Infragistics.Win.UltraWinGrid
             RaiseEvent AfterRowsDeleted(Me, EventArgs.Empty)
         End Sub
 
-        Private Sub ViewCellLeave(sender As Object, e As DataGridViewCellEventArgs)
-            If busy = 0 AndAlso ActiveCell IsNot Nothing Then RaiseEvent BeforeCellDeactivate(Me, New CancelEventArgs())
-        End Sub
-
-        Private Sub ViewRowLeave(sender As Object, e As DataGridViewCellEventArgs)
-            If busy > 0 Then Return
+        ' Called before the current cell moves: a finished edit is committed first, then
+        ' BeforeCellDeactivate and, when the row changes, BeforeRowDeactivate and AfterRowUpdate.
+        Friend Sub BeforeCurrentCellMove(col As Integer, row As Integer)
+            Dim cur = View.CurrentCell
+            If busy > 0 OrElse cur Is Nothing OrElse (cur.ColumnIndex = col AndAlso cur.RowIndex = row) Then Return
+            If View.IsCurrentCellInEditMode Then View.EndEdit()
+            If ActiveCell IsNot Nothing Then RaiseEvent BeforeCellDeactivate(Me, New CancelEventArgs())
+            If View.CurrentCell Is Nothing OrElse View.CurrentCell.RowIndex = row Then Return
             If ActiveRow IsNot Nothing Then RaiseEvent BeforeRowDeactivate(Me, New CancelEventArgs())
             CommitRow(Nothing)
         End Sub
@@ -468,6 +468,11 @@ Namespace Infragistics.Win.UltraWinGrid
             grid.RaiseKeyDown(e)
             KeyRaised = True
             Return e.Handled OrElse MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+
+        Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+            grid.BeforeCurrentCellMove(columnIndex, rowIndex)
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         End Function
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)

@@ -20,12 +20,12 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
             Using w = XmlWriter.Create(fileName, New XmlWriterSettings With {.Indent = True})
                 w.WriteStartDocument()
                 w.WriteProcessingInstruction("mso-application", "progid=""Excel.Sheet""")
-                w.WriteStartElement("Workbook", ns)
+                w.WriteStartElement("", "Workbook", ns)
                 w.WriteAttributeString("xmlns", "ss", Nothing, ns)
-                w.WriteStartElement("Worksheet", ns)
-                w.WriteAttributeString("Name", ns, "Sheet1")
-                w.WriteStartElement("Table", ns)
-                w.WriteStartElement("Row", ns)
+                w.WriteStartElement("", "Worksheet", ns)
+                w.WriteAttributeString("ss", "Name", ns, "Sheet1")
+                w.WriteStartElement("", "Table", ns)
+                w.WriteStartElement("", "Row", ns)
                 For Each c In cols
                     WriteCell(w, c.HeaderText)
                 Next
@@ -33,7 +33,7 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
                 For Each g As DataGridViewRow In grid.View.Rows
                     Dim r = TryCast(g.Tag, DataRow)
                     If r Is Nothing Then Continue For
-                    w.WriteStartElement("Row", ns)
+                    w.WriteStartElement("", "Row", ns)
                     For Each c In cols
                         WriteCell(w, r(c.Index))
                     Next
@@ -45,12 +45,12 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
 
         Private Shared Sub WriteCell(w As XmlWriter, value As Object)
             Const ns = "urn:schemas-microsoft-com:office:spreadsheet"
-            w.WriteStartElement("Cell", ns)
+            w.WriteStartElement("", "Cell", ns)
             If Not IsDBNull(value) AndAlso value IsNot Nothing Then
                 Dim number = TypeOf value Is Integer OrElse TypeOf value Is Short OrElse TypeOf value Is Long OrElse
                     TypeOf value Is Byte OrElse TypeOf value Is Single OrElse TypeOf value Is Double OrElse TypeOf value Is Decimal
-                w.WriteStartElement("Data", ns)
-                w.WriteAttributeString("Type", ns, If(number, "Number", "String"))
+                w.WriteStartElement("", "Data", ns)
+                w.WriteAttributeString("ss", "Type", ns, If(number, "Number", "String"))
                 w.WriteString(Convert.ToString(value, CultureInfo.InvariantCulture))
                 w.WriteEndElement()
             End If
