@@ -131,7 +131,7 @@ Public Class ColorSchema
             Dim B As Byte = binReader.ReadByte
             ' FromArgb with three arguments sets alpha to 255, so a color saved as (10, 20, 30)
             ' loads as ARGB (255, 10, 20, 30).
-            c.color = Color.FromArgb(R, G, B)
+            c.color = System.Drawing.Color.FromArgb(R, G, B)
             addColor(c)
         Next
         count = binReader.ReadInt16

@@ -271,7 +271,7 @@ Public Class MDBDatabase
                     End If
                     ' The copied template supplies the current table layout; importEffectsDataBase
                     ' then fills it from the old file.
-                    File.Copy(FXGEN.Path.AppPath() & "\resources\templates\efx.dt", .FileName)
+                    File.Copy(Global.FXGEN.Path.AppPath() & "\resources\templates\efx.dt", .FileName)
                     ' If the import fails, no Return is reached and the function returns Nothing,
                     ' not "", so callers must treat both as no result.
                     If DbManagement.importEffectsDataBase(oldFilename, .FileName) Then

@@ -305,8 +305,8 @@ Partial Public Class frm_Main
 
     Private Sub UltraGrid2_InitializeLayout(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles UltraGrid2.InitializeLayout
 
-        Me.UltraGrid2.DisplayLayout.Override.CellAppearance.BorderColor = Color.Gray
-        Me.UltraGrid2.DisplayLayout.Bands(0).Layout.Override.RowAppearance.BorderColor = Color.Gray
+        Me.UltraGrid2.DisplayLayout.Override.CellAppearance.BorderColor = System.Drawing.Color.Gray
+        Me.UltraGrid2.DisplayLayout.Bands(0).Layout.Override.RowAppearance.BorderColor = System.Drawing.Color.Gray
         Me.UltraGrid2.DisplayLayout.Scrollbars = Scrollbars.Both
         Me.UltraGrid2.DisplayLayout.UseFixedHeaders = True
         ' A cleared NAME cell is stored as an empty string instead of a null.
@@ -363,8 +363,8 @@ Partial Public Class frm_Main
     Private Sub UltraGrid1_InitializeLayout(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles UltraGrid1.InitializeLayout
         ' /*Beginning of automatic formatting of ultraGrid1
 
-        Me.UltraGrid1.DisplayLayout.Override.CellAppearance.BorderColor = Color.Gray
-        Me.UltraGrid1.DisplayLayout.Bands(0).Layout.Override.RowAppearance.BorderColor = Color.Gray
+        Me.UltraGrid1.DisplayLayout.Override.CellAppearance.BorderColor = System.Drawing.Color.Gray
+        Me.UltraGrid1.DisplayLayout.Bands(0).Layout.Override.RowAppearance.BorderColor = System.Drawing.Color.Gray
         Me.UltraGrid1.DisplayLayout.Scrollbars = Scrollbars.Both
         Me.UltraGrid1.DisplayLayout.UseFixedHeaders = True
         ' UltraGrid1's band must have the same named columns as UltraGrid2's, apart from NAME, MFG
