@@ -116,7 +116,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 If g Is Nothing Then
                     View.CurrentCell = Nothing
                 Else
-                    Dim col = If(View.CurrentCell Is Nothing, View.Columns.GetFirstColumn(DataGridViewElementStates.Visible).Index, View.CurrentCell.ColumnIndex)
+                    Dim col = If(View.CurrentCell Is Nothing, FirstVisibleColumn(), View.CurrentCell.ColumnIndex)
                     View.CurrentCell = g.Cells(col)
                 End If
             End Set
@@ -228,6 +228,14 @@ Namespace Infragistics.Win.UltraWinGrid
             Return False
         End Function
 
+        Private Function FirstVisibleColumn() As Integer
+            Dim first = 0
+            For Each c As DataGridViewColumn In View.Columns
+                If c.Visible AndAlso (Not View.Columns(first).Visible OrElse c.DisplayIndex < View.Columns(first).DisplayIndex) Then first = c.Index
+            Next
+            Return first
+        End Function
+
         Friend Function FindViewRow(tag As Object) As DataGridViewRow
             For Each g As DataGridViewRow In View.Rows
                 If g.Tag Is tag Then Return g
@@ -258,8 +266,11 @@ Namespace Infragistics.Win.UltraWinGrid
                     If Not IsFilteredOut(r) Then list.Add(MakeRow(r, Color.Empty))
                 Next
                 View.Rows.AddRange(list.ToArray())
-                Dim g = FindViewRow(keepTag)
-                If g IsNot Nothing AndAlso keepCol >= 0 AndAlso View.Columns(keepCol).Visible Then View.CurrentCell = g.Cells(keepCol)
+                ' Without a current row before, the first data row becomes current, not the add-row.
+                Dim g = If(keepTag Is Nothing, Nothing, FindViewRow(keepTag))
+                If g Is Nothing Then g = list.Find(Function(x) TypeOf x.Tag Is DataRow)
+                If keepCol < 0 OrElse Not View.Columns(keepCol).Visible Then keepCol = FirstVisibleColumn()
+                If g IsNot Nothing Then View.CurrentCell = g.Cells(keepCol)
                 lastRowTag = If(View.CurrentRow Is Nothing, Nothing, View.CurrentRow.Tag)
             Finally
                 busy -= 1
