@@ -13,6 +13,8 @@ Public Module Program
     Private invoker As Control
     Private ReadOnly started As New ManualResetEvent(False)
     Private ReadOnly gate As New Object
+    ''' <summary>The message boxes shown while the program started.</summary>
+    Public StartMessages As List(Of String)
 
     Public Sub Start()
         SyncLock gate
@@ -33,6 +35,8 @@ Public Module Program
         invoker.CreateControl()
         Dialogs.Install()
         Call New Global.FXGEN.FXGEN().init()
+        StartMessages = Dialogs.Seen.ToList()
+        Dialogs.Reset()
         started.Set()
         Application.Run()
     End Sub
@@ -130,7 +134,7 @@ Public Module Dialogs
     End Sub
 
     Public Function Click(f As Control, caption As String) As Boolean
-        Dim b = f.Controls.OfType(Of ButtonBase)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = caption)
+        Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = caption)
         If b Is Nothing Then Return False
         b.PerformClick()
         Return True
@@ -148,7 +152,7 @@ Public Module Dialogs
             If answers.Count > 0 Then
                 answers.Dequeue()(dialog)
             ElseIf Not Click(dialog, "OK") Then
-                dialog.Controls.OfType(Of ButtonBase)().FirstOrDefault()?.PerformClick()
+                dialog.Controls.OfType(Of Button)().FirstOrDefault()?.PerformClick()
             End If
         Finally
             busy = False
