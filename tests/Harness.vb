@@ -61,6 +61,29 @@ Public Module Program
         End Get
     End Property
 
+    ''' <summary>
+    ''' Clicks the menu, toolbar or context-menu item of a tool key, as the user does; a disabled or
+    ''' hidden item does nothing, as for the user.
+    ''' </summary>
+    Public Sub ClickTool(key As String)
+        Dim strips = Main.Controls.OfType(Of ToolStrip)().Concat({Main.Library_tree.ContextMenuStrip, Main.Layers_Tree.ContextMenuStrip})
+        Dim item = strips.SelectMany(Function(s) Flatten(s.Items)).FirstOrDefault(Function(i) i.Name = key)
+        If item Is Nothing Then Throw New ArgumentException("no item for tool " & key)
+        item.PerformClick()
+    End Sub
+
+    Private Iterator Function Flatten(items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+        For Each i As ToolStripItem In items
+            Yield i
+            Dim menu = TryCast(i, ToolStripDropDownItem)
+            If menu IsNot Nothing Then
+                For Each inner In Flatten(menu.DropDownItems)
+                    Yield inner
+                Next
+            End If
+        Next
+    End Function
+
     ''' <summary>A new empty folder for a test's files.</summary>
     Public Function NewFolder() As String
         Return Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "fxgen-" & Guid.NewGuid().ToString("N"))).FullName

@@ -399,6 +399,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         Friend Sub ShowIn(ByVal target As ToolStripItemCollection)
             If InstanceProps.IsFirstInGroup Then target.Add(New ToolStripSeparator)
             Dim item = NewItem()
+            item.Name = Key
             Dim img = TryCast(SharedProps.AppearancesSmall.Appearance.Image, Image)
             If img IsNot Nothing Then item.Image = img
             Items.Add(item)
