@@ -1,0 +1,180 @@
+Imports System.IO
+Imports System.Reflection
+Imports VSDSupport
+Imports XtremePropertyGrid
+Imports Node = PureComponents.TreeView.Node
+Imports Tree = PureComponents.TreeView.TreeView
+
+Public Class EffectJobTests
+
+    ' ---- the user's hands: mouse on the trees, typing in the property grids ----
+
+    Private Shared Sub Mouse(c As Control, method As String, p As Point, Optional clicks As Integer = 1)
+        Dim e As New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0)
+        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>Where the node is drawn. The trees of the closed main window get their window
+    ''' handle back first, so that they lay their nodes out as on screen.</summary>
+    Private Shared Function Centre(n As TreeNode) As Point
+        If Not n.TreeView.IsHandleCreated Then n.TreeView.Handle.ToInt32()
+        n.EnsureVisible()
+        Return New Point(n.Bounds.X + n.Bounds.Width \ 2, n.Bounds.Y + n.Bounds.Height \ 2)
+    End Function
+
+    ''' <summary>A click on the node. The library tree's click previews, which arms the 15 s
+    ''' licence re-check (Timer1); it is disarmed again so it cannot close dialogs of later steps.</summary>
+    Private Shared Sub Click(tree As Tree, n As TreeNode)
+        Mouse(tree, "OnMouseDown", Centre(n))
+        Mouse(tree, "OnMouseUp", Centre(n))
+        Main.Timer1.Enabled = False
+    End Sub
+
+    Private Shared Sub DoubleClick(tree As Tree, n As TreeNode)
+        Click(tree, n)
+        Mouse(tree, "OnMouseDoubleClick", Centre(n), 2)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {EventArgs.Empty})
+        Main.Timer1.Enabled = False
+    End Sub
+
+    Private Shared Sub Drag(tree As Tree, n As TreeNode, onto As TreeNode)
+        Mouse(tree, "OnMouseDown", Centre(n))
+        Mouse(tree, "OnMouseMove", Centre(onto))
+        Mouse(tree, "OnMouseUp", Centre(onto))
+    End Sub
+
+    ''' <summary>Types the new label into the edit box a rename opened and presses Enter.</summary>
+    Private Shared Sub TypeLabel(tree As Tree, text As String)
+        tree.Controls(0).Text = text
+        tree.SelectedNode.EndEdit(False)
+    End Sub
+
+    Private Shared ReadOnly Property Grid As AxXtremePropertyGrid.AxPropertyGrid
+        Get
+            Return Main.PropertyGrid.propertyGrid
+        End Get
+    End Property
+
+    Private Shared Function Editor(g As AxXtremePropertyGrid.AxPropertyGrid, caption As String) As Control
+        g.Refresh()
+        Return Descendants(g).First(Function(c) c.Name = "editor" AndAlso CType(c.Tag, PropertyGridItem).Caption = caption)
+    End Function
+
+    Private Shared Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
+        For Each k As Control In c.Controls
+            Yield k
+            For Each d In Descendants(k)
+                Yield d
+            Next
+        Next
+    End Function
+
+    ''' <summary>Enters a value in the row of that caption as the user does: types it, picks it
+    ''' from the row's list, ticks it, or picks the colour (an OLE colour number).</summary>
+    Private Shared Sub Edit(caption As String, value As Object, Optional g As AxXtremePropertyGrid.AxPropertyGrid = Nothing)
+        g = If(g, Grid)
+        Dim ed = Editor(g, caption)
+        If TypeOf ed Is CheckBox Then
+            CType(ed, CheckBox).Checked = CBool(value)
+        ElseIf TypeOf ed Is Button Then
+            ed.BackColor = ColorTranslator.FromOle(CInt(value))
+        ElseIf TypeOf ed Is ComboBox AndAlso CType(ed, ComboBox).DropDownStyle = ComboBoxStyle.DropDownList Then
+            Dim box = CType(ed, ComboBox)
+            box.SelectedIndex = box.Items.IndexOf(CStr(value))
+        Else
+            ed.Text = CStr(value)
+        End If
+        g.CommitEdit(ed)
+    End Sub
+
+    Private Shared Function Shown(caption As String) As Object
+        Return Grid.FindItem(caption)?.Value
+    End Function
+
+    ' ---- set-ups through the program's own tools ----
+
+    Private Shared Sub NewLibrary()
+        Dialogs.Press("No")
+        ClickTool("MnuFXGNewLibrary")
+        Dialogs.Reset()
+    End Sub
+
+    Private Shared Function NewEffect() As String
+        ClickTool("MnuCTFXGNewEffect")
+        Return Global.FXGEN.globals.currentEffect.Name
+    End Function
+
+    Private Shared Function LibNode(key As String) As Node
+        Return Main.Library_tree.GetNodeByKey(key)
+    End Function
+
+    Private Shared Function LayerNode(id As Integer) As Node
+        Return Main.Layers_Tree.GetNodeByKey(CStr(id))
+    End Function
+
+    ''' <summary>Selects the layer node, then adds a layer of that kind with its context tool;
+    ''' returns the new layer's ID.</summary>
+    Private Shared Function AddLayer(under As Integer, tool As String) As Integer
+        Click(Main.Layers_Tree, LayerNode(under))
+        ClickTool("MnuCTFXGAdd" & tool & "Layer")
+        Return CInt(LayerNode(under).Nodes(LayerNode(under).Nodes.Count - 1).Key)
+    End Function
+
+    Private Shared Function Lib_() As EffectLibrary
+        Return Global.FXGEN.globals.currentLibrary
+    End Function
+
+    ''' <summary>Saves the library under a new name and opens it again through the menu.</summary>
+    Private Shared Sub SaveAndReopen()
+        Dim file = IO.Path.Combine(NewFolder(), "effects.lib")
+        Dialogs.GiveFile(file)
+        ClickTool("MnuFXGSaveLibrary")
+        Dialogs.GiveFile(file)
+        ClickTool("MnuFXGOpenLibrary")
+    End Sub
+
+    ''' <summary>Saves, reopens and opens the effect again with a double-click.</summary>
+    Private Shared Function Reopened(effect As String) As Shell
+        SaveAndReopen()
+        DoubleClick(Main.Library_tree, LibNode(effect))
+        Return Lib_().ShellLibrary.GetShell(effect)
+    End Function
+
+    ' ---- jobs ----
+
+    <Fact>
+    Public Sub NewEffectAndNewPatternAreUniquelyNamedAndOpen()
+        Run(Sub()
+                NewLibrary()
+                Dim first = NewEffect()
+                Dim second = NewEffect()
+                Assert.Equal({"Unnamed effect 1", "Unnamed effect 2"}, {first, second})
+                Assert.Equal(LibNode("EFFECTS"), LibNode(second).Parent)
+                Assert.Equal(second, LayerNode(0).Text)
+                Assert.True(Main.UltraToolbarsManager1.Tools("MnuCTFXGAddStarLayer").SharedProps.Enabled)
+                ClickTool("MnuCTFXGNewPattern")
+                Assert.Equal(LibNode("PATTERNS"), LibNode("Unnamed pattern 1").Parent)
+                Assert.NotNull(Lib_().PatternLibrary.GetPattern("Unnamed pattern 1"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddingEachKindOfLayerPutsItUnderTheSelectedLayer()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim kinds = {"Star", "Shell", "Pattern", "Delay", "Repeat", "Behavior", "Sound"}
+                Dim ids = kinds.Select(Function(k) AddLayer(0, k)).ToList()
+                Dim delay = ids(3)
+                Click(Main.Layers_Tree, LayerNode(delay))
+                DoubleClick(Main.Components_Tree, Main.Components_Tree.GetNodeByKey("STAR"))
+                Dim root = Lib_().ShellLibrary.GetShell(name).GetLayer(0)
+                Assert.Equal({1, 2, 7, 3, 6, 4, 5}, root.childrenList.Select(Function(l) l.type).ToArray())
+                Assert.Equal(kinds, Enumerable.Range(0, 7).Select(Function(i) LayerNode(0).Nodes(i).Text).ToArray())
+                Assert.All(ids, Sub(id) Assert.NotNull(LayerNode(id).Image))
+                Assert.Equal("Star", LayerNode(delay).Nodes(0).Text)
+                Assert.IsType(Of StarLayer)(Lib_().ShellLibrary.GetShell(name).GetLayer(CInt(LayerNode(delay).Nodes(0).Key)))
+            End Sub)
+    End Sub
+
+End Class
