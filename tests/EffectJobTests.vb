@@ -14,12 +14,16 @@ Public Class EffectJobTests
         GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
-    ''' <summary>Where the node is drawn. The trees of the closed main window get their window
-    ''' handle back first, so that they lay their nodes out as on screen.</summary>
+    ''' <summary>A point on the node as drawn. The trees of the closed main window get their
+    ''' window handle back first, so that they lay their nodes out as on screen.</summary>
     Private Shared Function Centre(n As TreeNode) As Point
         If Not n.TreeView.IsHandleCreated Then n.TreeView.Handle.ToInt32()
         n.EnsureVisible()
-        Return New Point(n.Bounds.X + n.Bounds.Width \ 2, n.Bounds.Y + n.Bounds.Height \ 2)
+        Dim x = n.Bounds.X + n.Bounds.Width \ 2
+        For y = 1 To n.TreeView.ClientSize.Height Step 2
+            If n.TreeView.GetNodeAt(x, y) Is n Then Return New Point(x, y + 7)
+        Next
+        Throw New InvalidOperationException("node not drawn: " & n.Text)
     End Function
 
     ''' <summary>A click on the node. The library tree's click previews, which arms the 15 s
@@ -174,6 +178,155 @@ Public Class EffectJobTests
                 Assert.All(ids, Sub(id) Assert.NotNull(LayerNode(id).Image))
                 Assert.Equal("Star", LayerNode(delay).Nodes(0).Text)
                 Assert.IsType(Of StarLayer)(Lib_().ShellLibrary.GetShell(name).GetLayer(CInt(LayerNode(delay).Nodes(0).Key)))
+            End Sub)
+    End Sub
+
+    Private Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    <Fact>
+    Public Sub ClickingAnEffectOrPatternPreviewsIt()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                AddLayer(AddLayer(0, "Delay"), "Star")
+                AddLayer(0, "Shell")
+                ClickTool("MnuCTFXGNewPattern")
+                Click(Main.Library_tree, LibNode(name))
+                Assert.Equal(name, Shown("Effect name"))
+                Assert.Equal("Playing", Field(Main.TestViewerControl1, "state"))
+                Assert.Equal(name, CType(Field(Main.TestViewerControl1, "params"), TestViewer.PlayerParams).effectName)
+                Assert.Equal(1, CType(Field(Main.DistributionViewerControl1, "distributions"), IList).Count)
+                Click(Main.Library_tree, LibNode("Unnamed pattern 1"))
+                Assert.Equal("Unnamed pattern 1", Shown("Pattern name"))
+                Assert.Equal("Unnamed pattern 1", CType(Field(Main.TestViewerControl1, "params"), TestViewer.PlayerParams).effectName)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAnEffectShowsItsLayersPropertiesAndTestingParameters()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim star = AddLayer(AddLayer(0, "Delay"), "Star")
+                NewEffect()
+                DoubleClick(Main.Library_tree, LibNode(name))
+                Assert.Equal(name, LayerNode(0).Text)
+                Assert.Equal("Star", LayerNode(star).Text)
+                Assert.Equal("Delay", LayerNode(star).Parent.Text)
+                Assert.Equal(name, Shown("Effect name"))
+                Assert.Equal(150, CInt(Main.TestingParameters.propertyGrid.FindItem("Test caliber").Value))
+                Assert.Equal(2000, CInt(Main.TestingParameters.propertyGrid.FindItem("Test duration").Value))
+                Main.Layers_Tree.SelectedNode = Nothing
+                Main.Library_tree.SelectedNode = LibNode(name)
+                ClickTool("MnuCTFXGOpenEffect")
+                Assert.Equal(name, LayerNode(0).Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RenamingAnEffectRenamesItUnlessTheNameIsInUse()
+        Run(Sub()
+                NewLibrary()
+                Dim first = NewEffect()
+                Dim second = NewEffect()
+                Click(Main.Library_tree, LibNode(first))
+                ClickTool("MnuCTFXGRenameEffect")
+                TypeLabel(Main.Library_tree, "Comet")
+                Assert.NotNull(Lib_().ShellLibrary.GetShell("Comet"))
+                Assert.Null(Lib_().ShellLibrary.GetShell(first))
+                Click(Main.Library_tree, LibNode("Comet"))
+                ClickTool("MnuCTFXGRenameEffect")
+                TypeLabel(Main.Library_tree, second)
+                Assert.Contains("Error: That name is already in use.", Dialogs.Seen)
+                Assert.Equal("Comet", LibNode("Comet").Text)
+                Assert.NotNull(Lib_().ShellLibrary.GetShell("Comet"))
+                Click(Main.Library_tree, LibNode("EFFECTS"))
+                ClickTool("MnuCTFXGRenameEffect")
+                Assert.Equal(0, Main.Library_tree.Controls.Count)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DuplicatingAndRemovingEffectsAndPatternsChangeLibraryAndTree()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                ClickTool("MnuCTFXGNewPattern")
+                Click(Main.Library_tree, LibNode(name))
+                ClickTool("MnuCTFXGDuplicate")
+                Assert.NotNull(Lib_().ShellLibrary.GetShell(name & " 1"))
+                Click(Main.Library_tree, LibNode("Unnamed pattern 1"))
+                ClickTool("MnuCTFXGDuplicate")
+                Assert.NotNull(LibNode("Unnamed pattern 1 1"))
+                Click(Main.Library_tree, LibNode(name & " 1"))
+                Dialogs.Press("Yes")
+                ClickTool("MnuCTFXGRemoveEffect")
+                Assert.Null(Lib_().ShellLibrary.GetShell(name & " 1"))
+                Assert.Null(LibNode(name & " 1"))
+                Click(Main.Library_tree, LibNode("Unnamed pattern 1"))
+                Dialogs.Press("No")
+                ClickTool("MnuCTFXGRemoveEffect")
+                Assert.NotNull(Lib_().PatternLibrary.GetPattern("Unnamed pattern 1"))
+                Dialogs.Reset()
+                Click(Main.Library_tree, LibNode("PATTERNS"))
+                ClickTool("MnuCTFXGRemoveEffect")
+                Assert.Empty(Dialogs.Seen)
+                Assert.NotNull(LibNode("PATTERNS"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RenamingDuplicatingAndRemovingLayers()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim star = AddLayer(0, "Star")
+                Click(Main.Layers_Tree, LayerNode(star))
+                ClickTool("MnuCTFXGRenameLayer")
+                TypeLabel(Main.Layers_Tree, "Tail")
+                Assert.Equal("Tail", Global.FXGEN.globals.currentEffect.GetLayer(star).name)
+                Assert.Equal("Tail", Shown("Layer Name"))
+                For i = 1 To 2
+                    Click(Main.Layers_Tree, LayerNode(star))
+                    ClickTool("MnuCTFXGDuplicateLayer")
+                Next
+                Dim root = Lib_().ShellLibrary.GetShell(name).GetLayer(0)
+                Assert.Equal({"Tail", "Tail 1", "Tail 2"}, root.childrenList.Select(Function(l) l.name).ToArray())
+                Assert.Equal("Tail 2", LayerNode(0).Nodes(2).Text)
+                Click(Main.Layers_Tree, LayerNode(0).Nodes(1))
+                ClickTool("MnuCTFXGRemoveLayer")
+                Assert.Equal({"Tail", "Tail 2"}, root.childrenList.Select(Function(l) l.name).ToArray())
+                Assert.Equal(2, LayerNode(0).Nodes.Count)
+                Click(Main.Layers_Tree, LayerNode(0))
+                ClickTool("MnuCTFXGRemoveLayer")
+                Assert.NotNull(LayerNode(0))
+                ClickTool("MnuCTFXGRenameLayer")
+                TypeLabel(Main.Layers_Tree, "Other")
+                Assert.Contains(Dialogs.Seen, Function(m) m.Contains("Please use the property inspector"))
+                Assert.Equal(name, LayerNode(0).Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DraggingALayerOntoAnotherMovesItThereButNotBesideTheRoot()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim star = AddLayer(0, "Star")
+                Dim delay = AddLayer(0, "Delay")
+                Drag(Main.Layers_Tree, LayerNode(star), LayerNode(delay))
+                Dim shell = Lib_().ShellLibrary.GetShell(name)
+                Assert.Equal(delay, shell.GetFatherLayer(star).ID)
+                Assert.Equal(LayerNode(delay), LayerNode(star).Parent)
+                Dim aboveRoot = Centre(LayerNode(0)) - New Size(0, 6)
+                Mouse(Main.Layers_Tree, "OnMouseDown", Centre(LayerNode(delay)))
+                Mouse(Main.Layers_Tree, "OnMouseMove", aboveRoot)
+                Mouse(Main.Layers_Tree, "OnMouseUp", aboveRoot)
+                Assert.Equal(1, Main.Layers_Tree.Nodes.Count)
+                Assert.Equal(0, shell.GetFatherLayer(delay).ID)
+                Assert.Equal(LayerNode(0), LayerNode(delay).Parent)
             End Sub)
     End Sub
 
