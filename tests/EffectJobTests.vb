@@ -19,9 +19,12 @@ Public Class EffectJobTests
     Private Shared Function Centre(n As TreeNode) As Point
         If Not n.TreeView.IsHandleCreated Then n.TreeView.Handle.ToInt32()
         n.EnsureVisible()
-        Dim x = n.Bounds.X + n.Bounds.Width \ 2
-        For y = 1 To n.TreeView.ClientSize.Height Step 2
-            If n.TreeView.GetNodeAt(x, y) Is n Then Return New Point(x, y + 7)
+        For tries = 1 To 2
+            Dim x = n.Bounds.X + n.Bounds.Width \ 2
+            For y = 1 To n.TreeView.ClientSize.Height Step 2
+                If n.TreeView.GetNodeAt(x, y) Is n Then Return New Point(x, y + 7)
+            Next
+            n.TreeView.TopNode = n ' scrolled to, as the user would
         Next
         Throw New InvalidOperationException("node not drawn: " & n.Text)
     End Function
@@ -128,13 +131,25 @@ Public Class EffectJobTests
         Return Global.FXGEN.globals.currentLibrary
     End Function
 
+    ''' <summary>Types the name into the file dialog's "File name:" box and presses Open/Save
+    ''' (Dialogs.GiveFile types into the first combo box, which is "Save as type:" once the
+    ''' dialog has a filter).</summary>
+    Private Shared Sub GiveName(file As String)
+        Dialogs.Handle(Function(f)
+                           Dim label = f.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
+                           f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = file
+                           Return Dialogs.Click(f, "Open") OrElse Dialogs.Click(f, "Save")
+                       End Function)
+    End Sub
+
     ''' <summary>Saves the library under a new name and opens it again through the menu.</summary>
     Private Shared Sub SaveAndReopen()
         Dim file = IO.Path.Combine(NewFolder(), "effects.lib")
-        Dialogs.GiveFile(file)
+        GiveName(file)
         ClickTool("MnuFXGSaveLibrary")
-        Dialogs.GiveFile(file)
+        GiveName(file)
         ClickTool("MnuFXGOpenLibrary")
+        Assert.Equal(file, Global.FXGEN.globals.currentLibraryPath)
     End Sub
 
     ''' <summary>Saves, reopens and opens the effect again with a double-click.</summary>
@@ -327,6 +342,144 @@ Public Class EffectJobTests
                 Assert.Equal(1, Main.Layers_Tree.Nodes.Count)
                 Assert.Equal(0, shell.GetFatherLayer(delay).ID)
                 Assert.Equal(LayerNode(0), LayerNode(delay).Parent)
+            End Sub)
+    End Sub
+
+    ''' <summary>Opens the effect's layer in the property grid, as a click on its node does.</summary>
+    Private Shared Function Layer_(shell As Shell, id As Integer) As Object
+        Click(Main.Layers_Tree, LayerNode(id))
+        Return shell.GetLayer(id)
+    End Function
+
+    <Fact>
+    Public Sub EffectPropertiesEditedInTheGridAreSavedWithTheLibrary()
+        Run(Sub()
+                NewLibrary()
+                NewEffect()
+                Main.Library_tree.SelectedNode = LibNode(Global.FXGEN.globals.currentEffect.Name)
+                ClickTool("MnuCTFXGOpenEffect")
+                Edit("Base caliber", 200)
+                Edit("Effect type", "Ground")
+                Edit("Description", "Red peony")
+                Edit("Effect name", "Peony")
+                Assert.Equal("Peony", LibNode("Peony").Text)
+                Dim e = Reopened("Peony")
+                Assert.Equal({"200", "SHELL_GROUND", "Red peony"}, {CStr(e.BaseCaliber), e.ShellType.ToString(), e.Description})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StarLayerPropertiesReachTheLayer()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim id = AddLayer(0, "Star")
+                Layer_(Lib_().ShellLibrary.GetShell(name), id)
+                Assert.True(Grid.FindItem("Tail size").ReadOnly)
+                Edit("Layer Name", "Main stars")
+                Edit("Star type", "Comet")
+                Edit("Tail size", 3)
+                Edit("Number of stars", 40)
+                Edit("Quantity by caliber", True)
+                Edit("Star size", 2.5)
+                Edit("Star duration", 1800)
+                Edit("Duration by effect duration", True)
+                Edit("Color index", 2)
+                Edit("Opening", 30)
+                Edit("Opening variation", 5)
+                Edit("Distribution accuracy", 7)
+                Edit("Distribution color", &HFF8000)
+                Edit("Layer step", 3)
+                Edit("Alpha", 10)
+                Edit("Beta", 20)
+                Edit("Width", 90)
+                Edit("Height", 45)
+                Edit("Surface type", "Cone")
+                Edit("Creation type", "Horizontal")
+                Dim s = CType(Reopened(name).GetLayer(id), StarLayer)
+                Assert.Equal("Main stars", s.name)
+                Assert.Equal({"Comet", "3", "40", "True", "2.5", "1800", "True", "2"},
+                             {s.particleName, CStr(s.sprayCustomData.sprayAmplitude), CStr(s.particleCount), CStr(s.caliberRelated), CStr(s.particleSize), CStr(s.particleDuration), CStr(s.SDDuration), CStr(s.colorIndex)})
+                Dim d = s.distribution
+                Assert.Equal({30, 5, 7, 3, 10, 20, 90, 45, 2, 2}, {d.opening, d.openingVariation, d.distributionAccuracy, s.layerStep, d.alpha, d.beta, d.width, d.height, d.surfaceType, d.creationType})
+                Layer_(Lib_().ShellLibrary.GetShell(name), id)
+                Assert.Equal(&HFF8000, CInt(Shown("Distribution color")))
+                Assert.False(Grid.FindItem("Tail size").ReadOnly)
+                Click(Main.Layers_Tree, LayerNode(0))
+                Assert.Equal(&HFF8000, CInt(Shown("Distribution color")))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ShellLayerPropertiesReachTheLayer()
+        Run(Sub()
+                NewLibrary()
+                Dim inner = NewEffect()
+                Dim name = NewEffect()
+                Dim id = AddLayer(0, "Shell")
+                Layer_(Lib_().ShellLibrary.GetShell(name), id)
+                Edit("Inner shell", inner)
+                Edit("Inner shell count", 4)
+                Edit("Inner shell by caliber", True)
+                Edit("Pre-fire time", 0.5)
+                Edit("Inner shell duration", 900)
+                Edit("Inner shell caliber", 75)
+                Edit("Burst height", 120)
+                Edit("Burst height variation", 15)
+                Edit("Inner shell color index", 3)
+                Edit("Preset", "Upper half sphere")
+                Edit("Distribution accuracy", 6)
+                Edit("Inner shell distribution color", &HFF)
+                Edit("Inner shell layer step", 2)
+                Dim s = CType(Reopened(name).GetLayer(id), ShellLayer)
+                Assert.Equal(inner, s.effectName)
+                Assert.Equal({4, 1, 0.5, 900, 75, 120, 15, 3, 6, &HFF, 2}, {s.effectCount, If(s.caliberRelated, 1, 0), s.pft, s.effectDuration, s.caliber, s.height, s.distribution.openingVariation, s.colorIndex, s.distribution.distributionAccuracy, s.layerColor, s.layerStep})
+                Assert.Equal({0, 90, 180, 180, 1, 2}, {s.distribution.alpha, s.distribution.beta, s.distribution.width, s.distribution.height, s.distribution.surfaceType, s.distribution.creationType})
+                Layer_(Lib_().ShellLibrary.GetShell(name), id)
+                Assert.Equal(120, CInt(Shown("Burst height")))
+                Assert.Equal("Upper half sphere", Shown("Preset"))
+                Click(Main.Layers_Tree, LayerNode(0))
+                Assert.Equal({120, 2}, {CInt(Shown("Burst height")), CInt(Shown("Inner shell layer step"))})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PatternDelayRepeatBehaviorAndSoundLayerPropertiesReachTheLayers()
+        Run(Sub()
+                NewLibrary()
+                ClickTool("MnuCTFXGNewPattern")
+                Dim name = NewEffect()
+                Dim shell = Lib_().ShellLibrary.GetShell(name)
+                Dim ids = {"Pattern", "Delay", "Repeat", "Behavior", "Sound"}.Select(Function(k) AddLayer(0, k)).ToArray()
+                Layer_(shell, ids(0))
+                Edit("Pattern used", "Unnamed pattern 1")
+                Edit("Pattern caliber", 100)
+                Edit("Pattern duration", 1500)
+                Edit("Pan", 12)
+                Edit("Tilt", 34)
+                Edit("Pattern height", 56)
+                Layer_(shell, ids(1))
+                Edit("Delay duration", 250)
+                Edit("Delay by effect duration", True)
+                Layer_(shell, ids(2))
+                Edit("Repeat count", 5)
+                Edit("Repeat by effect duration", True)
+                Layer_(shell, ids(3))
+                Edit("Behavior name", "Wind")
+                Edit("Activation time", 300)
+                Edit("Wind speed", 8)
+                Edit("Wind direction", 270)
+                Layer_(shell, ids(4))
+                Edit("Sound file", CType(Editor(Grid, "Sound file"), ComboBox).Items(0))
+                Dim e = Reopened(name)
+                Dim p = CType(e.GetLayer(ids(0)), PatternLayer)
+                Assert.Equal("Unnamed pattern 1", p.patternName)
+                Assert.Equal({100, 1500, 12, 34, 56}, {p.caliber, p.particleDuration, p.alpha, p.beta, p.height})
+                Dim d = CType(e.GetLayer(ids(1)), DelayLayer), r = CType(e.GetLayer(ids(2)), RepeatLayer)
+                Assert.Equal({"250", "True", "5", "True"}, {CStr(d.duration), CStr(d.SDDuration), CStr(r.count), CStr(r.SDCount)})
+                Dim b = CType(e.GetLayer(ids(3)), BehaviorLayer)
+                Assert.Equal({"Wind", "300", "8", "270"}, {b.behaviorName, CStr(b.activationTime), CStr(b.customValues(0)), CStr(b.customValues(1))})
+                Assert.EndsWith("blank.mp3", CType(e.GetLayer(ids(4)), SoundLayer).filename)
             End Sub)
     End Sub
 
