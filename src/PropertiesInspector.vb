@@ -242,9 +242,8 @@ Module PropertiesInspector
                 mainItem = CategoryLayerValues.AddChildItem( _
                 XtremePropertyGrid.PropertyItemType.xtpItemTypeColor, _
                 messages.getMessage("PIStarDistColor"), Conversion.reverseColor(traceLayer.layerColor))
-                ' Only this color item passes layerColor through Conversion.reverseColor. The
-                ' shell color item and the all-layers color items show layerColor as stored, so
-                ' anything reading these items back must know which form each one holds.
+                ' The star color items pass layerColor through Conversion.reverseColor, as the
+                ' handler stores the reverse. The shell color items show layerColor as stored.
                 mainItem.Description = messages.getMessage("PIHStarDistColor")
                 mainItem.Flags = XtremePropertyGrid.PropertyItemFlags.xtpFlagHasComboButton
                 tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
@@ -400,7 +399,7 @@ Module PropertiesInspector
 
 
                 'oblicuacion modeable como distancia del suelo de la rafaga
-                mainItem = CategoryLayerValues.AddChildItem(XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, messages.getMessage("PIShellHeight"), traceLayer.distribution.distributionAccuracy)
+                mainItem = CategoryLayerValues.AddChildItem(XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, messages.getMessage("PIShellHeight"), traceLayer.height)
                 mainItem.Description = messages.getMessage("PIHShellHeight")
                 tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
                 tag.type = PropertyTag.propertyType.DetailsValue
@@ -449,7 +448,7 @@ Module PropertiesInspector
                 'precision de la distribucion
                 mainItem = CategoryLayerValues.AddChildItem( _
                     XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, _
-                    messages.getMessage("PIDistAccuracy") + frmMain.Layers_Tree.SelectedNode.Key, traceLayer.distribution.distributionAccuracy)
+                    messages.getMessage("PIDistAccuracy"), traceLayer.distribution.distributionAccuracy)
                 mainItem.Description = messages.getMessage("PIHDistAccuracy")
                 tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
                 tag.type = PropertyTag.propertyType.DetailsValue
@@ -458,14 +457,14 @@ Module PropertiesInspector
                 'Color de la distribucion
                 mainItem = CategoryLayerValues.AddChildItem( _
                 XtremePropertyGrid.PropertyItemType.xtpItemTypeColor, _
-                messages.getMessage("PIStarDistColor"), traceLayer.layerColor)
+                messages.getMessage("PIShellDistColor"), traceLayer.layerColor)
                 mainItem.Description = messages.getMessage("PIHStarDistColor")
                 tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
                 tag.type = PropertyTag.propertyType.DetailsValue
                 mainItem.Tag = tag
 
                 'Paso en la capa
-                mainItem = CategoryLayerValues.AddChildItem(XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, messages.getMessage("PIStarLayerStep"), traceLayer.layerStep)
+                mainItem = CategoryLayerValues.AddChildItem(XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, messages.getMessage("PIShellLayerStep"), traceLayer.layerStep)
                 ' Unlike the star case, the shell layer step has no fixed list of choices, so any
                 ' number can be entered.
                 mainItem.Description = messages.getMessage("PIHStarLayerStep")
@@ -907,7 +906,7 @@ Module PropertiesInspector
                 'Color de la distribucion
                 mainItem = CategoryLayerValues.AddChildItem( _
                 XtremePropertyGrid.PropertyItemType.xtpItemTypeColor, _
-                messages.getMessage("PIStarDistColor"), traceLayer.layerColor)
+                messages.getMessage("PIStarDistColor"), Conversion.reverseColor(traceLayer.layerColor))
                 mainItem.Description = messages.getMessage("PIHStarDistColor")
                 tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue
@@ -1104,14 +1103,14 @@ Module PropertiesInspector
                 'Color de la distribucion
                 mainItem = CategoryLayerValues.AddChildItem( _
                 XtremePropertyGrid.PropertyItemType.xtpItemTypeColor, _
-                messages.getMessage("PIStarDistColor"), traceLayer.layerColor)
+                messages.getMessage("PIShellDistColor"), traceLayer.layerColor)
                 mainItem.Description = messages.getMessage("PIHStarDistColor")
                 tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue
                 mainItem.Tag = tag
 
                 'Paso en la capa
-                mainItem = CategoryLayerValues.AddChildItem(XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, messages.getMessage("PIStarLayerStep"), traceLayer.layerStep)
+                mainItem = CategoryLayerValues.AddChildItem(XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, messages.getMessage("PIShellLayerStep"), traceLayer.layerStep)
                 mainItem.Description = messages.getMessage("PIHStarLayerStep")
                 tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue
@@ -1157,7 +1156,7 @@ Module PropertiesInspector
                 'oblicuacion modeable como distancia del suelo de la rafaga
                 mainItem = CategoryLayerValues.AddChildItem( _
                     XtremePropertyGrid.PropertyItemType.xtpItemTypeNumber, _
-                    messages.getMessage("PIShellHeight"), traceLayer.distribution.distributionAccuracy)
+                    messages.getMessage("PIShellHeight"), traceLayer.height)
                 mainItem.Description = messages.getMessage("PIHShellHeight")
                 tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue

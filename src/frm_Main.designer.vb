@@ -185,7 +185,7 @@ Partial Class frm_Main
             layerInstance = currentEffect.GetLayer((e.item).Tag.layerID)
             layerInstance.SDDuration = (e.item).Value
 
-        ElseIf caption = messages.getMessage("PIColorIndex") Then
+        ElseIf caption = messages.getMessage("PIColorIndex") Or caption = messages.getMessage("PIShellColorIndex") Then
             'Layer's color index
             If currentEffect.GetLayer((e.item).Tag.layerID).type = 1 Then
                 Dim layerInstance As StarLayer
