@@ -483,4 +483,20 @@ Public Class EffectJobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub TestingParametersAreKeptWithTheEffect()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim tp = Main.TestingParameters.propertyGrid
+                Edit("Test caliber", 200, tp)
+                Edit("Test duration", 4500, tp)
+                Edit("Color 3", &HFF, tp)
+                Assert.Equal("FF0000", tp.FindItem("Hex value #3").Value)
+                NewEffect()
+                Reopened(name)
+                Assert.Equal({200, 4500, &HFF}, {CInt(tp.FindItem("Test caliber").Value), CInt(tp.FindItem("Test duration").Value), CInt(tp.FindItem("Color 3").Value)})
+            End Sub)
+    End Sub
+
 End Class
