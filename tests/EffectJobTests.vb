@@ -131,23 +131,12 @@ Public Class EffectJobTests
         Return Global.FXGEN.globals.currentLibrary
     End Function
 
-    ''' <summary>Types the name into the file dialog's "File name:" box and presses Open/Save
-    ''' (Dialogs.GiveFile types into the first combo box, which is "Save as type:" once the
-    ''' dialog has a filter).</summary>
-    Private Shared Sub GiveName(file As String)
-        Dialogs.Handle(Function(f)
-                           Dim label = f.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
-                           f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = file
-                           Return Dialogs.Click(f, "Open") OrElse Dialogs.Click(f, "Save")
-                       End Function)
-    End Sub
-
     ''' <summary>Saves the library under a new name and opens it again through the menu.</summary>
     Private Shared Sub SaveAndReopen()
         Dim file = IO.Path.Combine(NewFolder(), "effects.lib")
-        GiveName(file)
+        Dialogs.GiveFile(file)
         ClickTool("MnuFXGSaveLibrary")
-        GiveName(file)
+        Dialogs.GiveFile(file)
         ClickTool("MnuFXGOpenLibrary")
         Assert.Equal(file, Global.FXGEN.globals.currentLibraryPath)
     End Sub
@@ -496,6 +485,27 @@ Public Class EffectJobTests
                 NewEffect()
                 Reopened(name)
                 Assert.Equal({200, 4500, &HFF}, {CInt(tp.FindItem("Test caliber").Value), CInt(tp.FindItem("Test duration").Value), CInt(tp.FindItem("Color 3").Value)})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAPatternOpensOnePatternEditorWhoseDotsAreSavedWithTheLibrary()
+        Run(Sub()
+                NewLibrary()
+                ClickTool("MnuCTFXGNewPattern")
+                Dim name = Global.FXGEN.globals.currentPattern.Name
+                Main.Library_tree.SelectedNode = LibNode(name)
+                ClickTool("MnuCTFXGOpenEffect")
+                Dim editor = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "Pattern Editor")
+                Pump()
+                Mouse(editor.Controls.OfType(Of Panel)().First(), "OnMouseClick", New Point(150, 150))
+                ClickTool("MnuCTFXGOpenEffect")
+                Assert.Contains(Dialogs.Seen, Function(m) m.Contains("another instance of the Pattern Editor is running"))
+                Assert.Single(Application.OpenForms.Cast(Of Form)(), Function(f) f.Text = "Pattern Editor")
+                editor.Close()
+                SaveAndReopen()
+                Click(Main.Library_tree, LibNode(name))
+                Assert.Equal(1, CInt(Shown("Number of stars")))
             End Sub)
     End Sub
 

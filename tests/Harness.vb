@@ -122,8 +122,8 @@ Public Module Dialogs
     ''' <summary>Queues the file name(s) to give the next file dialog (quoted names for several).</summary>
     Public Sub GiveFile(name As String)
         answers.Enqueue(Function(f)
-                            Dim box = f.Controls.OfType(Of ComboBox)().First()
-                            box.Text = name
+                            Dim label = f.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
+                            f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = name
                             Return Click(f, "Open") OrElse Click(f, "Save")
                         End Function)
     End Sub
