@@ -873,8 +873,7 @@ Partial Public Class frm_Main
                     .OverwritePrompt = True
                     .ValidateNames = True
                     .DereferenceLinks = True
-                    .ShowDialog(Me)
-                    If sw.FileName <> "" Then
+                    If .ShowDialog(Me) = DialogResult.OK Then
                         fx.filename = sw.FileName
                         ' The parent key is compared in upper case to choose effect or pattern.
                         ' The node text gives the name of the element saved.

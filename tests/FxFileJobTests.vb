@@ -80,6 +80,48 @@ Public Class FxFileJobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AdvancedExportAsksForAFolderAndCreatesAMissingOneOnlyAfterYes()
+        Run(Sub()
+                MakeLibrary()
+                Dim missing = IO.Path.Combine(NewFolder(), "out")
+                Dim form = OpenExportSelection()
+                Find(Of ListView)(form, "exportList").Items(0).Checked = True
+                Dim export = Find(Of Button)(form, "btnExport")
+                export.PerformClick()
+                Assert.Equal({"FXGEN: Please choose a destination folder first."}, Dialogs.Seen)
+
+                Find(Of TextBox)(form, "destFolder").Text = missing
+                Dialogs.Press("No")
+                export.PerformClick()
+                Assert.False(Directory.Exists(missing))
+                Dialogs.Press("Yes")
+                export.PerformClick()
+                form.Close()
+                Assert.Equal({"Fire_Blue.fx"}, Directory.GetFiles(missing).Select(AddressOf IO.Path.GetFileName).ToArray())
+                Assert.Equal({"FXGEN: Please choose a destination folder first.", "Create Folder: The destination folder does not exist. Create it now?",
+                              "Create Folder: The destination folder does not exist. Create it now?", "FXGEN: Export finished."}, Dialogs.Seen)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CancellingExportOneWritesNothing()
+        Run(Sub()
+                MakeLibrary()
+                Dim dir = NewFolder()
+                Dim before = Environment.CurrentDirectory
+                Environment.CurrentDirectory = dir
+                Try
+                    SelectNode(Main.Library_tree.GetNodeByKey("Fire:Blue"))
+                    Dialogs.Handle(Function(f) Dialogs.Click(f, "Cancel"))
+                    ClickTool("MnuFXGExportFx")
+                Finally
+                    Environment.CurrentDirectory = before
+                End Try
+                Assert.Empty(Directory.GetFiles(dir))
+            End Sub)
+    End Sub
+
     Private Shared Function MakeLibrary() As EffectLibrary
         NewLibrary()
         ClickTool("MnuCTFXGNewEffect")
