@@ -17,15 +17,15 @@ Public Class FxFileJobTests
                 Dim dir = NewFolder()
                 Dim proposed As String = Nothing
                 SelectNode(Main.Library_tree.GetNodeByKey("Fire:Blue"))
-                GiveFile(IO.Path.Combine(dir, "effect.fx"), Sub(p) proposed = p)
+                Dialogs.GiveFile(IO.Path.Combine(dir, "effect.fx"), Sub(p) proposed = p)
                 ClickTool("MnuFXGExportFx")
                 Assert.Equal("Fire_Blue", proposed)
                 SelectNode(Main.Library_tree.GetNodeByKey("Unnamed pattern 1"))
-                GiveFile(IO.Path.Combine(dir, "pattern.fx"))
+                Dialogs.GiveFile(IO.Path.Combine(dir, "pattern.fx"))
                 ClickTool("MnuFXGExportFx")
 
                 NewLibrary()
-                GiveFile("""" & IO.Path.Combine(dir, "effect.fx") & """ """ & IO.Path.Combine(dir, "pattern.fx") & """")
+                Dialogs.GiveFile("""" & IO.Path.Combine(dir, "effect.fx") & """ """ & IO.Path.Combine(dir, "pattern.fx") & """")
                 ClickTool("MnuFXGOpenEffectFromFx")
 
                 Assert.Equal(Snapshot(made), Snapshot(globals.currentLibrary))
@@ -39,12 +39,12 @@ Public Class FxFileJobTests
         Run(Sub()
                 Dim made = MakeLibrary()
                 Dim dir = NewFolder()
-                GiveFolder(dir)
+                Dialogs.GiveFolder(dir)
                 ClickTool("MnuFXGExportAll")
                 Assert.Equal({"Fire_Blue.fx", "Unnamed pattern 1.fx"}, Directory.GetFiles(dir).Select(AddressOf IO.Path.GetFileName).OrderBy(Function(n) n).ToArray())
 
                 NewLibrary()
-                GiveFolder(dir)
+                Dialogs.GiveFolder(dir)
                 ClickTool("MnuFXGImportFolder")
 
                 Assert.Equal(Snapshot(made), Snapshot(globals.currentLibrary))
@@ -65,7 +65,7 @@ Public Class FxFileJobTests
                 Find(Of RadioButton)(form, "Rb2").PerformClick()
                 Assert.Equal({"Unnamed pattern 1", "Unnamed pattern 2"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
                 list.Items(1).Checked = True
-                GiveFolder(dir)
+                Dialogs.GiveFolder(dir)
                 Find(Of Button)(form, "UltraButton1").PerformClick()
                 Assert.Equal(dir, Find(Of TextBox)(form, "destFolder").Text)
                 Find(Of Button)(form, "btnExport").PerformClick()
@@ -74,7 +74,7 @@ Public Class FxFileJobTests
                 Assert.Equal("FXGEN: Export finished.", Dialogs.Seen.Last())
 
                 NewLibrary()
-                GiveFile(IO.Path.Combine(dir, "Unnamed pattern 2.fx"))
+                Dialogs.GiveFile(IO.Path.Combine(dir, "Unnamed pattern 2.fx"))
                 ClickTool("MnuFXGOpenEffectFromFx")
                 Assert.Equal(Describe(made.PatternLibrary.GetPattern("Unnamed pattern 2")), Describe(globals.currentLibrary.PatternLibrary.GetPattern("Unnamed pattern 2")))
             End Sub)
@@ -173,26 +173,6 @@ Public Class FxFileJobTests
     Private Shared Function Find(Of T As Control)(form As Form, name As String) As T
         Return CType(form.Controls.Find(name, True).Single(), T)
     End Function
-
-    ''' <summary>The Mono file dialog's name box (the editable combo; the first one is the
-    ''' file-type list); several names are given as "a" "b". Reports the proposed name.</summary>
-    Private Shared Sub GiveFile(name As String, Optional proposed As Action(Of String) = Nothing)
-        Dialogs.Handle(Function(f)
-                           Dim box = f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
-                           proposed?.Invoke(box.Text)
-                           box.Text = name
-                           Return Dialogs.Click(f, "Open") OrElse Dialogs.Click(f, "Save")
-                       End Function)
-    End Sub
-
-    ''' <summary>The Mono folder dialog's tree can't select a folder outside its roots, so the
-    ''' folder is given to the dialog itself, then OK.</summary>
-    Private Shared Sub GiveFolder(folder As String)
-        Dialogs.Handle(Function(f)
-                           CType(f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FolderBrowserDialog).SelectedPath = folder
-                           Return Dialogs.Click(f, "OK")
-                       End Function)
-    End Sub
 
     Private Shared Function Snapshot(library As EffectLibrary) As String
         Dim items As New List(Of String)

@@ -50,6 +50,12 @@ Public Module Program
                                                  steps()
                                              Catch ex As Exception
                                                  err = ex
+                                             Finally
+                                                 ' A preview arms the 15 s re-check of the key
+                                                 ' (Timer1), which refuses as the check in Load
+                                                 ' did and would close the window the later
+                                                 ' steps work on; it is stopped between steps.
+                                                 Main.Timer1.Enabled = False
                                              End Try
                                          End Sub))
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
@@ -119,20 +125,26 @@ Public Module Dialogs
         answers.Enqueue(Function(f) Click(f, button))
     End Sub
 
-    ''' <summary>Queues the file name(s) to give the next file dialog (quoted names for several).</summary>
-    Public Sub GiveFile(name As String)
+    ''' <summary>
+    ''' Queues the file name(s) to type into the next file dialog's name box (Mono's syntax for
+    ''' several: each quoted); what the dialog proposed there is handed to proposed.
+    ''' </summary>
+    Public Sub GiveFile(name As String, Optional proposed As Action(Of String) = Nothing)
         answers.Enqueue(Function(f)
-                            Dim label = f.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
-                            f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = name
+                            Dim box = f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+                            proposed?.Invoke(box.Text)
+                            box.Text = name
                             Return Click(f, "Open") OrElse Click(f, "Save")
                         End Function)
     End Sub
 
-    ''' <summary>Queues the folder to choose in the next folder dialog.</summary>
+    ''' <summary>
+    ''' Queues the folder to choose in the next folder dialog. Mono's folder tree can't select a
+    ''' folder outside its roots, so the folder is given to the dialog itself, then OK.
+    ''' </summary>
     Public Sub GiveFolder(folder As String)
         answers.Enqueue(Function(f)
-                            Dim tree = f.Controls.OfType(Of TreeView)().First()
-                            tree.GetType().GetProperty("SelectedPath").SetValue(tree, folder)
+                            CType(f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FolderBrowserDialog).SelectedPath = folder
                             Return Click(f, "OK")
                         End Function)
     End Sub
