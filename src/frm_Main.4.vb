@@ -557,7 +557,7 @@ Partial Public Class frm_Main
                 ' This save runs in both cases, to the path just chosen or to the existing one.
                 ' Its result alone decides whether the modified flag is cleared.
                 If currentLibrary.Save(currentLibraryPath) = False Then
-                    MsgBox("FXGUnableToSaveFile", MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
+                    MsgBox(messages.getMessage("FXGUnableToSaveFile"), MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
                 Else
                     ' Clean LibraryIsModified flag
                     libraryIsModified = False
