@@ -576,7 +576,6 @@ Partial Public Class frm_Main
                         currentLibraryPath = sw.FileName
                         currentLibrary.Path = sw.FileName
                         PropertyGrid.Refresh()
-                    End If
                     ' Update Property grid
                     frmMain.PropertyGrid.propertyGrid.Categories.Clear()
                     Dim dspCtg As PropertyGridItem
@@ -603,6 +602,7 @@ Partial Public Class frm_Main
                     Toolbars.reCreateMRU(UltraToolbarsManager1)
                     ' Clean LibraryIsModified flag
                     libraryIsModified = False
+                    End If
                 End With
             Case "MnuFXGImportLibrary"
                 Dim sw As New OpenFileDialog()
