@@ -146,7 +146,7 @@ Partial Public Class frm_Main
                         ' without asking again.
                         currentLibraryPath = .FileName
                     Else
-                        Return MsgBoxResult.No
+                        Return MsgBoxResult.Cancel
                     End If
                 End With ' mySaveDialog
             Else
