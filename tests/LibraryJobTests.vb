@@ -196,7 +196,7 @@ Public Class LibraryJobTests
         Run(Sub()
                 Open(path)
                 Directory.Delete(folder, True)
-                Edit("Author", "Ann")
+                Edit("Author", "Bea")
                 Dialogs.Reset()
                 ClickTool("MnuFXGSaveLibrary")
                 Assert.Equal("Error: Unable to save the library file.", Dialogs.Seen.Single())
