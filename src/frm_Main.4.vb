@@ -557,7 +557,7 @@ Partial Public Class frm_Main
                 ' This save runs in both cases, to the path just chosen or to the existing one.
                 ' Its result alone decides whether the modified flag is cleared.
                 If currentLibrary.Save(currentLibraryPath) = False Then
-                    MsgBox("FXGUnableToSaveFile", MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
+                    MsgBox(messages.getMessage("FXGUnableToSaveFile"), MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
                 Else
                     ' Clean LibraryIsModified flag
                     libraryIsModified = False
@@ -576,7 +576,6 @@ Partial Public Class frm_Main
                         currentLibraryPath = sw.FileName
                         currentLibrary.Path = sw.FileName
                         PropertyGrid.Refresh()
-                    End If
                     ' Update Property grid
                     frmMain.PropertyGrid.propertyGrid.Categories.Clear()
                     Dim dspCtg As PropertyGridItem
@@ -603,6 +602,7 @@ Partial Public Class frm_Main
                     Toolbars.reCreateMRU(UltraToolbarsManager1)
                     ' Clean LibraryIsModified flag
                     libraryIsModified = False
+                    End If
                 End With
             Case "MnuFXGImportLibrary"
                 Dim sw As New OpenFileDialog()
