@@ -60,7 +60,7 @@ Public Class LibraryJobTests
 
                 Edit("Author", "Bob")
                 Dialogs.Press("Yes")
-                GiveFile(IO.Path.Combine(folder, "kept.lib"))
+                Dialogs.GiveFile(IO.Path.Combine(folder, "kept.lib"))
                 ClickTool("MnuFXGNewLibrary")
                 Assert.Equal("", Global.FXGEN.globals.currentLibrary.Author)
                 Assert.Equal("Bob", Reopen(IO.Path.Combine(folder, "kept.lib")).Author)
@@ -91,14 +91,14 @@ Public Class LibraryJobTests
         Dim path = MakeLibrary(NewFolder(), "Locked", "secret", {"Comet"}, {})
         Run(Sub()
                 NewLibrary()
-                GiveFile(path)
+                Dialogs.GiveFile(path)
                 Dialogs.Type("guess")
                 ClickTool("MnuFXGOpenLibrary")
                 Assert.Equal({"Locked Library: This library is locked. Enter its password:", "Error: Wrong password."}, Dialogs.Seen)
                 Assert.Equal("Unnamed Library", Main.Library_tree.GetNodeByKey("ROOT").Text)
                 Assert.DoesNotContain(path, RecentMenu())
 
-                GiveFile(path)
+                Dialogs.GiveFile(path)
                 Dialogs.Type("secret")
                 ClickTool("MnuFXGOpenLibrary")
                 Assert.Equal("Locked", Main.Library_tree.GetNodeByKey("ROOT").Text)
@@ -148,7 +148,7 @@ Public Class LibraryJobTests
                 NewLibrary()
                 Edit("Library name", "First")
                 Edit("Author", "Ann")
-                GiveFile(path)
+                Dialogs.GiveFile(path)
                 ClickTool("MnuFXGSaveLibrary")
                 Assert.False(Modified)
                 Assert.Contains(path, RecentMenu())
@@ -166,7 +166,7 @@ Public Class LibraryJobTests
         Run(Sub()
                 Open(source)
                 Edit("Library description", "Changed")
-                GiveFile(copy)
+                Dialogs.GiveFile(copy)
                 ClickTool("MnuFXGSaveLibraryAs")
                 Assert.False(Modified)
                 Dim expected = Global.FXGEN.globals.currentLibrary
@@ -211,7 +211,7 @@ Public Class LibraryJobTests
         Dim other = MakeLibrary(folder, "Other", "", {"Comet", "Willow"}, {"Heart"})
         Run(Sub()
                 Open(own)
-                GiveFile(other)
+                Dialogs.GiveFile(other)
                 ClickTool("MnuFXGImportLibrary")
                 Assert.Equal({"Comet", "Comet(1)", "Willow"}, Children("EFFECTS"))
                 Assert.Equal({"Heart", "Heart(1)"}, Children("PATTERNS"))
@@ -227,12 +227,12 @@ Public Class LibraryJobTests
         Dim locked = MakeLibrary(folder, "Locked", "secret", {"Willow"}, {})
         Run(Sub()
                 Open(own)
-                GiveFile(locked)
+                Dialogs.GiveFile(locked)
                 Dialogs.Type("guess")
                 ClickTool("MnuFXGImportLibrary")
                 Assert.Equal("Error: Wrong password.", Dialogs.Seen.Last())
                 Assert.Equal({"Comet"}, Children("EFFECTS"))
-                GiveFile(locked)
+                Dialogs.GiveFile(locked)
                 Dialogs.Type("secret")
                 ClickTool("MnuFXGImportLibrary")
                 Assert.Equal({"Comet", "Willow"}, Children("EFFECTS"))
@@ -308,17 +308,8 @@ Public Class LibraryJobTests
 
     Private Shared Sub Open(path As String)
         NewLibrary()
-        GiveFile(path)
+        Dialogs.GiveFile(path)
         ClickTool("MnuFXGOpenLibrary")
-    End Sub
-
-    ''' <summary>Types the name into the file dialog's file name box (Dialogs.GiveFile fills the
-    ''' first combo box, which in the Mono dialog is the file type list) and presses Open/Save.</summary>
-    Private Shared Sub GiveFile(name As String)
-        Dialogs.Handle(Function(f)
-                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-                           Return Dialogs.Click(f, "Open") OrElse Dialogs.Click(f, "Save")
-                       End Function)
     End Sub
 
     ''' <summary>Opens the file through the program and gives back the library it shows.</summary>
