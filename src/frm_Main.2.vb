@@ -490,6 +490,10 @@ Partial Public Class frm_Main
         Me.TestViewerControl1.Name = "TestViewerControl1"
         Me.TestViewerControl1.Size = New System.Drawing.Size(193, 343)
         Me.TestViewerControl1.TabIndex = 108
+        Dim TestViewerStatusBar As New Infragistics.Win.UltraWinStatusBar.UltraStatusBar With {.Dock = System.Windows.Forms.DockStyle.Bottom}
+        For Each PanelKey As String In New String() {"stop", "play", "pause", "snapshot", "resetCamera"} : TestViewerStatusBar.Panels.Add(PanelKey, PanelKey) : Next
+        AddHandler TestViewerStatusBar.PanelClick, AddressOf Me.TestViewerHandler
+        Me.TestViewerControl1.Controls.Add(TestViewerStatusBar)
         '
         'ImageList1
         '

@@ -157,8 +157,8 @@ Partial Public Class frm_Main
 		For i = 0 To 10 - 1
 			Try
 				Select Case i
-					Case 0 : UltraDockManager1.ControlPanes("PropertyGrid").Text = messages.getMessage("FXGCPPropertyGrid")
-					Case 1 : UltraDockManager1.ControlPanes("TestingParameters").Text = messages.getMessage("FXGCPTestingParameters")
+					Case 0 : UltraDockManager1.ControlPanes("PropertyGridPanel").Text = messages.getMessage("FXGCPPropertyGrid")
+					Case 1 : UltraDockManager1.ControlPanes("TestingParametersPanel").Text = messages.getMessage("FXGCPTestingParameters")
 					Case 2 : UltraDockManager1.ControlPanes("FilterManager").Text = messages.getMessage("FXGCPFilterManager")
 					Case 3 : UltraDockManager1.ControlPanes("EffectsSortGrid").Text = messages.getMessage("FXGCPEffectsSortGrid")
 					Case 4 : UltraDockManager1.ControlPanes("LibraryTree").Text = messages.getMessage("FXGCPLibraryTree")
