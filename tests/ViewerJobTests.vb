@@ -83,6 +83,9 @@ Public Class ViewerJobTests
                 Assert.Equal(75.0, p.caliber)
                 Assert.Equal(2500, p.duration)
                 Assert.Equal("FF0000-00FF00", p.colorString)
+                ' The double-click leaves the cell in edit mode; with no window handle here the
+                ' stand-in grid's current cell then moves to its filter row: click the cell again.
+                SelectReference(good)
                 Dim shown = Produce()
                 Assert.Contains("Effect: Comet" & vbLf, shown)
                 Assert.Contains("Caliber: 75" & vbLf, shown)
@@ -145,10 +148,10 @@ Public Class ViewerJobTests
                     Assert.All(Main.UltraDockManager1.ControlPanes.Cast(Of DockableControlPane)(), Sub(pane) Assert.Equal(Infragistics.Win.DefaultableBoolean.False, pane.Settings.AllowClose))
                 Next
                 Assert.Equal(3, seen.Distinct().Count())
-                Dialogs.GiveFile(file)
+                GiveFile(file)
                 ClickTool("MnuFXGSaveLayout")
                 ClickTool("MnuFXGLayout1")
-                Dialogs.GiveFile(file)
+                GiveFile(file)
                 ClickTool("MnuFXGOpenLayout")
                 Assert.Equal(seen(2), Arrangement())
             End Sub)
@@ -178,7 +181,7 @@ Public Class ViewerJobTests
                                   IO.File.WriteAllText(file, "not a layout")
                                   Dim started = StartAgain()
                                   Run(Sub()
-                                          Dialogs.GiveFile(file)
+                                          GiveFile(file)
                                           ClickTool("MnuFXGOpenLayout")
                                           Assert.Equal(started, Arrangement())
                                       End Sub)
@@ -256,6 +259,15 @@ Public Class ViewerJobTests
         ClickTool("MnuCTFXGOpenEffect")
     End Sub
 
+    ' Dialogs.GiveFile types into the first ComboBox of the Mono file dialog, which is its file type
+    ' list; the name belongs in the editable one.
+    Private Shared Sub GiveFile(name As String)
+        Dialogs.Handle(Function(f)
+                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
+                           Return Dialogs.Click(f, "Open") OrElse Dialogs.Click(f, "Save")
+                       End Function)
+    End Sub
+
     Private Shared Sub EditTesting(caption As String, change As Action(Of Control))
         Dim grid = Main.TestingParameters.propertyGrid
         Dim item = grid.FindItem(caption)
@@ -319,7 +331,7 @@ Public Class ViewerJobTests
     End Function
 
     Private Shared Sub NewEm()
-        Dialogs.GiveFile(IO.Path.Combine(NewFolder(), "effects.efx"))
+        GiveFile(IO.Path.Combine(NewFolder(), "effects.efx"))
         ClickTool("MnuFXGEMNew")
     End Sub
 
@@ -341,10 +353,14 @@ Public Class ViewerJobTests
         Return row
     End Function
 
-    Private Shared Sub DoubleClickReference(row As DataRow)
+    Private Shared Sub SelectReference(row As DataRow)
         Dim view = EmView()
         view.CurrentCell = view.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Tag Is row).Cells("VISUALREFERENCE")
-        Raise(view, "OnDoubleClick", EventArgs.Empty)
+    End Sub
+
+    Private Shared Sub DoubleClickReference(row As DataRow)
+        SelectReference(row)
+        Raise(EmView(), "OnDoubleClick", EventArgs.Empty)
     End Sub
 
     ' Where each area docks, how it shows its panes, which panes it holds (closed ones marked) and
