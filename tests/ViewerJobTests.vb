@@ -140,6 +140,7 @@ Public Class ViewerJobTests
     <Fact>
     Public Sub SavedLayoutOpensAgainAsSavedAndTheBuiltInOnesOpen()
         Run(Sub()
+                Dialogs.Reset()
                 Dim file = IO.Path.Combine(NewFolder(), "mine.fxl")
                 Dim seen As New List(Of String)
                 For Each tool In {"MnuFXGLayout1", "MnuFXGLayout3", "MnuFXGLayout2"}
@@ -163,6 +164,7 @@ Public Class ViewerJobTests
                                   Dim before = IO.File.ReadAllBytes(file)
                                   Dim wanted As String = Nothing
                                   Run(Sub()
+                                          Dialogs.Reset()
                                           ClickTool("MnuFXGLayout3")
                                           wanted = Arrangement()
                                           Dialogs.Press("No")
@@ -181,6 +183,7 @@ Public Class ViewerJobTests
                                   IO.File.WriteAllText(file, "not a layout")
                                   Dim started = StartAgain()
                                   Run(Sub()
+                                          Dialogs.Reset()
                                           GiveFile(file)
                                           ClickTool("MnuFXGOpenLayout")
                                           Assert.Equal(started, Arrangement())
@@ -203,6 +206,7 @@ Public Class ViewerJobTests
     <Fact>
     Public Sub AboutOpensAndClosesOnAClick()
         Run(Sub()
+                Dialogs.Reset()
                 Dim shown As Form = Nothing
                 Dialogs.Handle(Function(f)
                                    shown = f
@@ -326,6 +330,7 @@ Public Class ViewerJobTests
                            Return Dialogs.Click(f, "OK")
                        End Function)
         ClickTool("MnuFXGProducer")
+        If shown Is Nothing Then Dialogs.Reset()
         Assert.NotNull(shown)
         Return shown
     End Function
