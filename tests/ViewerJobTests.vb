@@ -221,8 +221,8 @@ Public Class ViewerJobTests
 
     <Fact>
     Public Sub WebSitesAndUserGuideShowTheErrorWhereNothingCanOpenThem()
-        ' Nothing on PATH can open an address here (the runtime looks for xdg-open, gnome-open,
-        ' kfmclient there), so no test can reach the network.
+        ' Mono opens an address or document with the first of xdg-open, gnome-open or kfmclient it
+        ' finds on PATH: an empty PATH while the tools are clicked keeps every run off the network.
         Dim path = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", NewFolder())
         Try
@@ -233,8 +233,10 @@ Public Class ViewerJobTests
                     Next
                     Assert.Equal(3, Dialogs.Seen.Count)
                     Assert.All(Dialogs.Seen, Sub(s) Assert.StartsWith(Msg("TitlesError") & ": ", s))
+                    Dialogs.Press("No")
                     ClickTool("MnuFXGNewLibrary")
-                    Assert.NotNull(Main.Library_tree.GetNodeByKey("ROOT"))
+                    Dialogs.Reset()
+                    Assert.Equal("Unnamed Library", Main.Library_tree.GetNodeByKey("ROOT").Text)
                 End Sub)
         Finally
             Environment.SetEnvironmentVariable("PATH", path)
