@@ -149,10 +149,10 @@ Public Class ViewerJobTests
                     Assert.All(Main.UltraDockManager1.ControlPanes.Cast(Of DockableControlPane)(), Sub(pane) Assert.Equal(Infragistics.Win.DefaultableBoolean.False, pane.Settings.AllowClose))
                 Next
                 Assert.Equal(3, seen.Distinct().Count())
-                GiveFile(file)
+                Dialogs.GiveFile(file)
                 ClickTool("MnuFXGSaveLayout")
                 ClickTool("MnuFXGLayout1")
-                GiveFile(file)
+                Dialogs.GiveFile(file)
                 ClickTool("MnuFXGOpenLayout")
                 Assert.Equal(seen(2), Arrangement())
             End Sub)
@@ -184,7 +184,7 @@ Public Class ViewerJobTests
                                   Dim started = StartAgain()
                                   Run(Sub()
                                           Dialogs.Reset()
-                                          GiveFile(file)
+                                          Dialogs.GiveFile(file)
                                           ClickTool("MnuFXGOpenLayout")
                                           Assert.Equal(started, Arrangement())
                                       End Sub)
@@ -265,15 +265,6 @@ Public Class ViewerJobTests
         ClickTool("MnuCTFXGOpenEffect")
     End Sub
 
-    ' Dialogs.GiveFile types into the first ComboBox of the Mono file dialog, which is its file type
-    ' list; the name belongs in the editable one.
-    Private Shared Sub GiveFile(name As String)
-        Dialogs.Handle(Function(f)
-                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-                           Return Dialogs.Click(f, "Open") OrElse Dialogs.Click(f, "Save")
-                       End Function)
-    End Sub
-
     Private Shared Sub EditTesting(caption As String, change As Action(Of Control))
         Dim grid = Main.TestingParameters.propertyGrid
         Dim item = grid.FindItem(caption)
@@ -338,7 +329,7 @@ Public Class ViewerJobTests
     End Function
 
     Private Shared Sub NewEm()
-        GiveFile(IO.Path.Combine(NewFolder(), "effects.efx"))
+        Dialogs.GiveFile(IO.Path.Combine(NewFolder(), "effects.efx"))
         ClickTool("MnuFXGEMNew")
     End Sub
 
