@@ -391,6 +391,8 @@ Namespace Infragistics.Win.UltraWinGrid
             busy -= 1
             RefreshRow(r)
             lastRowTag = r
+            ' The new row is not yet committed: Row.Update or leaving it raises AfterRowUpdate.
+            pendingRow = r
             RaiseEvent AfterRowInsert(Me, New RowEventArgs(New UltraGridRow(Me, r)))
             UpdateCell(r, col, text)
             RebuildLater()

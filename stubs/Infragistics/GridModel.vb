@@ -322,7 +322,18 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return view.DisplayIndex
             End Get
             Set(value As Integer)
-                view.DisplayIndex = Math.Max(0, Math.Min(value, view.DataGridView.Columns.Count - 1))
+                Dim wanted = Math.Max(0, Math.Min(value, view.DataGridView.Columns.Count - 1))
+                view.DisplayIndex = wanted
+                ' Mono breaks a tie in DisplayIndex by column index, which can leave the column one
+                ' place late: the order is then made by moving each column in turn past the end.
+                If view.DisplayIndex <> wanted Then
+                    Dim cols = view.DataGridView.Columns.Cast(Of DataGridViewColumn)().OrderBy(Function(c) c.DisplayIndex).ToList()
+                    cols.Remove(view)
+                    cols.Insert(wanted, view)
+                    For Each c In cols
+                        c.DisplayIndex = cols.Count
+                    Next
+                End If
             End Set
         End Property
 

@@ -521,11 +521,16 @@ Namespace Infragistics.Win.UltraWinToolbars
 
         Protected Overrides Function NewItem() As ToolStripItem
             Dim combo As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
-            If ValueList IsNot Nothing Then
-                For Each v In ValueList.ValueListItems
-                    combo.Items.Add(v.DisplayText)
-                Next
-            End If
+            ' The list is read from ValueList again when it drops down, so later changes to the
+            ' ValueList's items show.
+            Dim fill = Sub()
+                           Dim names = If(ValueList Is Nothing, New List(Of String), ValueList.ValueListItems.ConvertAll(Function(v) v.DisplayText))
+                           If names.SequenceEqual(combo.Items.Cast(Of String)) Then Return
+                           combo.Items.Clear()
+                           combo.Items.AddRange(names.ToArray())
+                       End Sub
+            fill()
+            AddHandler combo.DropDown, Sub() fill()
             AddHandler combo.SelectedIndexChanged, Sub() Text = combo.Text
             AddHandler combo.DropDownClosed,
                 Sub()
