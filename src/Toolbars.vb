@@ -316,5 +316,18 @@ Module Toolbars
         CreateComboOnToolbar(frmMain.UltraToolbarsManager1, "FSToolbar", "FSToolbar", "SortCombo", "Sorts", "NONE", False, True, sorts)
     End Sub
 
+    ''' <summary>
+    ''' Lists the sorts of the sort file now open in the FS toolbar made for an earlier one.
+    ''' </summary>
+    Public Sub fillSortCombo()
+        Dim myValueList As ValueList = CType(frmMain.UltraToolbarsManager1.Tools("SortCombo"), ComboBoxTool).ValueList
+        myValueList.ValueListItems.Clear()
+        For Each sortName As Object In SortFile.GetSortsNames(FSManager.FS_TYPES.EFFECTSORT)
+            Dim myValueListItem As New ValueListItem()
+            myValueListItem.DisplayText = CStr(sortName)
+            myValueList.ValueListItems.Add(myValueListItem)
+        Next
+    End Sub
+
 
 End Module

@@ -134,9 +134,10 @@ Partial Public Class frm_Main
                         UltraGrid2.DisplayLayout.Override.CellAppearance.TextTrimming = Infragistics.Win.TextTrimming.EllipsisCharacter
                         Try
                             ' Looking up a toolbar that does not exist yet throws. The first sort
-                            ' file opened therefore creates the FS toolbar, and later ones only
-                            ' make it visible again.
+                            ' file opened therefore creates the FS toolbar, and later ones make it
+                            ' visible again and list their own sorts in it.
                             UltraToolbarsManager1.Toolbars.Item("FSToolbar").Visible = True
+                            Call fillSortCombo()
                         Catch
                             Call createFSToolbar()
                         End Try
@@ -178,6 +179,7 @@ Partial Public Class frm_Main
                         UltraGrid2.DisplayLayout.Override.CellAppearance.TextTrimming = Infragistics.Win.TextTrimming.EllipsisCharacter
                         Try
                             UltraToolbarsManager1.Toolbars.Item("FSToolbar").Visible = True
+                            Call fillSortCombo()
                         Catch
                             Call createFSToolbar()
                         End Try
