@@ -54,6 +54,7 @@ Public Class SortJobTests
                 GiveName(file)
                 Dialogs.Press("Yes")
                 ClickTool("MnuFXGEMSortNew")
+                Assert.Contains(Dialogs.Seen, Function(m) m.Contains("already exists"))
 
                 Assert.Empty(SortRows())
                 OpenSortFile(file)
