@@ -113,7 +113,7 @@ Public Module Dialogs
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly answers As New Queue(Of Func(Of Form, Boolean))
     Private WithEvents ticker As Windows.Forms.Timer
-    Private busy As Boolean
+    Private answering As Form
 
     Friend Sub Install()
         ticker = New Windows.Forms.Timer With {.Interval = 50}
@@ -176,21 +176,18 @@ Public Module Dialogs
     End Function
 
     Private Sub Tick(sender As Object, e As EventArgs) Handles ticker.Tick
-        If busy Then Return
         Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not TypeOf f Is Global.FXGEN.frm_Main)
-        If dialog Is Nothing Then Return
-        busy = True
-        Try
-            Dim text = TryCast(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(dialog), String)
-            If text Is Nothing AndAlso dialog.Controls.OfType(Of TextBox)().Any() Then text = String.Join(" ", dialog.Controls.OfType(Of Label)().Select(Function(l) l.Text))
-            If text IsNot Nothing Then Seen.Add(dialog.Text & ": " & text)
-            If answers.Count > 0 Then
-                answers.Dequeue()(dialog)
-            ElseIf Not Click(dialog, "OK") Then
-                dialog.Controls.OfType(Of Button)().FirstOrDefault()?.PerformClick()
-            End If
-        Finally
-            busy = False
-        End Try
+        If dialog Is Nothing OrElse dialog Is answering Then Return
+        Dim text = TryCast(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(dialog), String)
+        If text Is Nothing AndAlso dialog.Controls.OfType(Of TextBox)().Any() Then text = String.Join(" ", dialog.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+        If text IsNot Nothing Then Seen.Add(dialog.Text & ": " & text)
+        Dim answer = If(answers.Count > 0, answers.Dequeue(), Function(f) Click(f, "OK") OrElse Click(f, f.Controls.OfType(Of Button)().First().Text))
+        ' Answered from the message loop, not inside this tick: Mono fires no tick while one
+        ' runs, and an answer may open a further dialog (an overwrite prompt) to answer.
+        answering = dialog
+        dialog.BeginInvoke(New MethodInvoker(Sub()
+                                                 answering = Nothing
+                                                 answer(dialog)
+                                             End Sub))
     End Sub
 End Module

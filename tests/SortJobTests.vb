@@ -51,7 +51,7 @@ Public Class SortJobTests
                 NewSortFile(file)
                 AddSort("Old", DurUpCalDown)
                 Dialogs.Reset()
-                GiveName(file)
+                Dialogs.GiveFile(file)
                 Dialogs.Press("Yes")
                 ClickTool("MnuFXGEMSortNew")
                 Assert.Contains(Dialogs.Seen, Function(m) m.Contains("already exists"))
@@ -138,25 +138,14 @@ Public Class SortJobTests
 
     ' ---- user steps ----
 
-    ' Harness.GiveFile fills the first combo box, which on Mono's file dialog is the file-type
-    ' list; the name goes in the editable one. The button is pressed once the answer is given,
-    ' so that an overwrite prompt it opens gets the next answer.
-    Private Shared Sub GiveName(name As String)
-        Dialogs.Handle(Function(f)
-                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-                           f.BeginInvoke(New MethodInvoker(Sub() If Not Dialogs.Click(f, "Save") Then Dialogs.Click(f, "Open")))
-                           Return True
-                       End Function)
-    End Sub
-
     Private Shared Sub NewSortFile(file As String)
-        GiveName(file)
+        Dialogs.GiveFile(file)
         ClickTool("MnuFXGEMSortNew")
         Pump()
     End Sub
 
     Private Shared Sub OpenSortFile(file As String)
-        GiveName(file)
+        Dialogs.GiveFile(file)
         ClickTool("MnuFXGEMSortOpen")
         Pump()
     End Sub
@@ -164,7 +153,7 @@ Public Class SortJobTests
     ' A new Effects Manager with four effects typed into its add-row: A (CAL 100, DUR 300),
     ' B (150, 300), C (100, 200), D (150, 500).
     Private Shared Sub NewEffectsManager(dir As String)
-        GiveName(IO.Path.Combine(dir, "show.efx"))
+        Dialogs.GiveFile(IO.Path.Combine(dir, "show.efx"))
         ClickTool("MnuFXGEMNew")
         Pump()
         Dim v = ViewOf(Main.UltraGrid1)
