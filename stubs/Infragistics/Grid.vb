@@ -195,11 +195,18 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         ' Commits a row (Nothing: the row with the last finished edit); that row raises AfterRowUpdate.
+        ' A row new from the add-row joins the table here.
         Friend Sub CommitRow(r As DataRow)
             If r IsNot Nothing AndAlso r.RowState <> DataRowState.Detached Then r.EndEdit()
             If pendingRow Is Nothing OrElse (r IsNot Nothing AndAlso r IsNot pendingRow) Then Return
             Dim done = pendingRow
             pendingRow = Nothing
+            If done.RowState = DataRowState.Detached Then
+                busy += 1
+                table.Rows.Add(done)
+                busy -= 1
+                RebuildLater()
+            End If
             RaiseEvent AfterRowUpdate(Me, New RowEventArgs(New UltraGridRow(Me, done)))
         End Sub
 
@@ -372,8 +379,9 @@ Namespace Infragistics.Win.UltraWinGrid
             pendingRow = r
         End Sub
 
-        ' Typing into the add-row adds a row filled with the columns' DefaultCellValue, raises
-        ' AfterRowInsert, then stores the typed value as a cell edit of the new row.
+        ' Typing into the add-row makes a row filled with the columns' DefaultCellValue, raises
+        ' AfterRowInsert, then stores the typed value as a cell edit of the new row. As a bound
+        ' list's new row, it joins the table only when committed (CommitRow).
         Private Sub InsertRow(g As DataGridViewRow, col As Integer, text As String)
             Dim b As New BeforeRowInsertEventArgs()
             RaiseEvent BeforeRowInsert(Me, b)
@@ -385,15 +393,11 @@ Namespace Infragistics.Win.UltraWinGrid
             For Each c In DisplayLayout.Bands(0).Columns
                 If c.DefaultCellValue IsNot Nothing Then r(c.Index) = c.DefaultCellValue
             Next
-            busy += 1
-            table.Rows.Add(r)
             g.Tag = r
-            busy -= 1
-            RefreshRow(r)
             lastRowTag = r
+            pendingRow = r
             RaiseEvent AfterRowInsert(Me, New RowEventArgs(New UltraGridRow(Me, r)))
             UpdateCell(r, col, text)
-            RebuildLater()
         End Sub
 
         ' Delete on selected data rows (AllowDelete): they leave the table, then AfterRowsDeleted.
