@@ -278,7 +278,7 @@ Partial Public Class frm_Main
                             ' them. Without the first step the last typed value would be left out.
                             UltraGrid1.PerformAction(UltraWinGrid.UltraGridAction.ExitEditMode)
                             UltraGrid1.UpdateData()
-                            EffectManagerfile.dataAdapter.Update(EffectManagerfile.dataSet)
+                            EffectManagerfile.dataAdapter.Update(gridDataTable)
                         End If
                         Dim dbHandler As New MDBDatabase()
                         Dim dbFileName As String

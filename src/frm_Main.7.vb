@@ -183,15 +183,15 @@ Partial Public Class frm_Main
         ' RowUpdated fires once for each row written.
         AddHandler EffectManagerfile.dataAdapter.RowUpdated, AddressOf OnRowUpdated
 
-        EffectManagerfile.dataAdapter.Update(EffectManagerfile.dataSet)
+        EffectManagerfile.dataAdapter.Update(gridDataTable)
     End Sub
 
     Private Sub UltraGrid1_AfterRowInsert(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles UltraGrid1.AfterRowInsert
-        EffectManagerfile.dataAdapter.Update(EffectManagerfile.dataSet)
+        EffectManagerfile.dataAdapter.Update(gridDataTable)
     End Sub
 
     Private Sub UltraGrid1_AfterRowsDeleted(ByVal sender As Object, ByVal e As System.EventArgs) Handles UltraGrid1.AfterRowsDeleted
-        EffectManagerfile.dataAdapter.Update(EffectManagerfile.dataSet)
+        EffectManagerfile.dataAdapter.Update(gridDataTable)
     End Sub
 
     Private Sub UltraGrid1_BeforeCellDeactivate(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles UltraGrid1.BeforeCellDeactivate
@@ -212,7 +212,7 @@ Partial Public Class frm_Main
         UltraGrid1.PerformAction(UltraGridAction.ExitEditMode)
 
 
-        EffectManagerfile.dataAdapter.Update(EffectManagerfile.dataSet)
+        EffectManagerfile.dataAdapter.Update(gridDataTable)
         ' Row.Update runs after the adapter Update, so anything it commits to the data set is sent
         ' by the next adapter Update.
         UltraGrid1.ActiveCell.Row.Update()
@@ -284,7 +284,7 @@ Partial Public Class frm_Main
     Private Sub UltraGrid1_AfterCellUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellEventArgs) Handles UltraGrid1.AfterCellUpdate
         ' With UpdateMode OnCellChange, this fires for each committed cell, so every cell edit is
         ' written to the database straight away.
-        EffectManagerfile.dataAdapter.Update(EffectManagerfile.dataSet)
+        EffectManagerfile.dataAdapter.Update(gridDataTable)
     End Sub
 
 #Region "Sort handling"
