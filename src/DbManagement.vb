@@ -265,9 +265,7 @@ Module DbManagement
                     cc2 = gdur
                 End If
 
-                ' Indexes run to UBound-1, so the final array element makes no row. The duration
-                ' array must hold at least as many entries as that.
-                For idx = 0 To UBound(cc1) - 1
+                For idx = 0 To UBound(cc1)
 
                     dr = ds2.Tables(0).NewRow
                     ' cc keeps counting across shells and patterns, so EffectIds stay distinct
@@ -369,7 +367,7 @@ Module DbManagement
 
             ' The pattern loop has no Try. An empty duration outside mode "510" makes CInt throw
             ' out of the function.
-            For idx = 0 To UBound(cc1) - 1
+            For idx = 0 To UBound(cc1)
                 dr = ds2.Tables(0).NewRow
                 If (mode = "510") Then
                     dr("EffectId") = cc
