@@ -22,6 +22,8 @@ Namespace Infragistics.Win.UltraWinGrid
         ' The row whose finished cell edit still owes an AfterRowUpdate (raised when leaving the row).
         Private pendingRow As DataRow
         Private lastRowTag As Object
+        ' The row new from the add-row while its insert is raised and its typed value stored.
+        Private inserting As DataRow
         Private ReadOnly filters As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
         Public Event InitializeLayout As EventHandler(Of InitializeLayoutEventArgs)
@@ -205,7 +207,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 busy += 1
                 table.Rows.Add(done)
                 busy -= 1
-                RebuildLater()
+                If done IsNot inserting Then RebuildLater()
             End If
             RaiseEvent AfterRowUpdate(Me, New RowEventArgs(New UltraGridRow(Me, done)))
         End Sub
@@ -397,8 +399,12 @@ Namespace Infragistics.Win.UltraWinGrid
             lastRowTag = r
             ' The new row joins the table when it is committed (Row.Update or leaving it).
             pendingRow = r
+            inserting = r
             RaiseEvent AfterRowInsert(Me, New RowEventArgs(New UltraGridRow(Me, r)))
             UpdateCell(r, col, text)
+            inserting = Nothing
+            ' Committed meanwhile (Row.Update): the rows are refilled once the typed value is stored.
+            If r.RowState <> DataRowState.Detached Then RebuildLater()
         End Sub
 
         ' Delete on selected data rows (AllowDelete): they leave the table, then AfterRowsDeleted.
@@ -425,9 +431,10 @@ Namespace Infragistics.Win.UltraWinGrid
         Friend Sub BeforeCurrentCellMove(col As Integer, row As Integer)
             Dim cur = View.CurrentCell
             If busy > 0 OrElse cur Is Nothing OrElse (cur.ColumnIndex = col AndAlso cur.RowIndex = row) Then Return
+            Dim target = If(row >= 0 AndAlso row < View.Rows.Count, View.Rows(row).Tag, Nothing)
             If View.IsCurrentCellInEditMode Then View.EndEdit()
             If ActiveCell IsNot Nothing Then RaiseEvent BeforeCellDeactivate(Me, New CancelEventArgs())
-            If View.CurrentCell Is Nothing OrElse View.CurrentCell.RowIndex = row Then Return
+            If View.CurrentCell Is Nothing OrElse View.CurrentRow.Tag Is target Then Return
             If ActiveRow IsNot Nothing Then RaiseEvent BeforeRowDeactivate(Me, New CancelEventArgs())
             CommitRow(Nothing)
         End Sub
@@ -487,7 +494,14 @@ Namespace Infragistics.Win.UltraWinGrid
         End Function
 
         Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+            Dim target = If(rowIndex >= 0 AndAlso rowIndex < Rows.Count, Rows(rowIndex), Nothing)
             grid.BeforeCurrentCellMove(columnIndex, rowIndex)
+            ' Committing the row left may refill the rows (at once, with no window handle to post
+            ' to): the move still goes to the row it was made to.
+            If target IsNot Nothing AndAlso (rowIndex >= Rows.Count OrElse Rows(rowIndex) IsNot target) Then
+                Dim g = grid.FindViewRow(target.Tag)
+                If g IsNot Nothing Then rowIndex = g.Index
+            End If
             Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         End Function
 
