@@ -161,8 +161,10 @@ Public Class SortJobTests
             Dim f = effect.Split(" "c)
             TypeCell(Main.UltraGrid1, 1, "EFFECTDESCRIPTION", f(0))
             Pump()
-            TypeCell(Main.UltraGrid1, v.Rows.Count - 1, "CAL", f(1))
-            TypeCell(Main.UltraGrid1, v.Rows.Count - 1, "DUR", f(2))
+            ' The new effect's row, wherever it is shown (committed when first left, it moves down).
+            Dim row = Function() v.Rows.Cast(Of DataGridViewRow)().First(Function(g) CStr(g.Cells("EFFECTDESCRIPTION").Value) = f(0)).Index
+            TypeCell(Main.UltraGrid1, row(), "CAL", f(1))
+            TypeCell(Main.UltraGrid1, row(), "DUR", f(2))
         Next
         Dialogs.Reset()
     End Sub

@@ -337,19 +337,26 @@ Public Class ViewerJobTests
         Return Main.UltraGrid1.Controls.OfType(Of DataGridView)().Single()
     End Function
 
-    ' Types a row into the Effects Manager's add-row and returns its DataRow.
+    ' Types a row into the Effects Manager's add-row, cell by cell as the user does, and returns
+    ' its DataRow.
     Private Shared Function TypeRow(reference As String, cal As String, dur As String) As DataRow
         Dim view = EmView()
-        Dim add = view.Rows.Cast(Of DataGridViewRow)().First(Function(r) Not TypeOf r.Tag Is DataRow AndAlso r.Index > 0)
-        add.Cells("VISUALREFERENCE").Value = reference
-        Dim row = DirectCast(add.Tag, DataRow)
+        TypeCell(view.Rows.Cast(Of DataGridViewRow)().First(Function(r) Not TypeOf r.Tag Is DataRow AndAlso r.Index > 0), "VISUALREFERENCE", reference)
+        Dim row = DirectCast(view.CurrentRow.Tag, DataRow)
         Pump()
-        Dim g = view.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Tag Is row)
-        g.Cells("CAL").Value = cal
-        g.Cells("DUR").Value = dur
+        TypeCell(view.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Tag Is row), "CAL", cal)
+        TypeCell(view.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Tag Is row), "DUR", dur)
         Pump()
         Return row
     End Function
+
+    Private Shared Sub TypeCell(g As DataGridViewRow, column As String, text As String)
+        Dim view = g.DataGridView
+        view.CurrentCell = g.Cells(column)
+        view.BeginEdit(True)
+        view.EditingControl.Text = text
+        view.EndEdit()
+    End Sub
 
     Private Shared Sub SelectReference(row As DataRow)
         Dim view = EmView()
