@@ -29,19 +29,16 @@ Public Class EffectJobTests
         Throw New InvalidOperationException("node not drawn: " & n.Text)
     End Function
 
-    ''' <summary>A click on the node. The library tree's click previews, which arms the 15 s
-    ''' licence re-check (Timer1); it is disarmed again so it cannot close dialogs of later steps.</summary>
+    ''' <summary>A click on the node.</summary>
     Private Shared Sub Click(tree As Tree, n As TreeNode)
         Mouse(tree, "OnMouseDown", Centre(n))
         Mouse(tree, "OnMouseUp", Centre(n))
-        Main.Timer1.Enabled = False
     End Sub
 
     Private Shared Sub DoubleClick(tree As Tree, n As TreeNode)
         Click(tree, n)
         Mouse(tree, "OnMouseDoubleClick", Centre(n), 2)
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {EventArgs.Empty})
-        Main.Timer1.Enabled = False
     End Sub
 
     Private Shared Sub Drag(tree As Tree, n As TreeNode, onto As TreeNode)
@@ -65,15 +62,6 @@ Public Class EffectJobTests
     Private Shared Function Editor(g As AxXtremePropertyGrid.AxPropertyGrid, caption As String) As Control
         g.Refresh()
         Return Descendants(g).First(Function(c) c.Name = "editor" AndAlso CType(c.Tag, PropertyGridItem).Caption = caption)
-    End Function
-
-    Private Shared Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
-        For Each k As Control In c.Controls
-            Yield k
-            For Each d In Descendants(k)
-                Yield d
-            Next
-        Next
     End Function
 
     ''' <summary>Enters a value in the row of that caption as the user does: types it, picks it

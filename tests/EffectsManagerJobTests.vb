@@ -17,27 +17,16 @@ Public Class EffectsManagerJobTests
         End Get
     End Property
 
-    ' Harness's GiveFile types into the first combo box of the Mono file dialog, its file-type list;
-    ' the file name box is the editable one. The button is pressed once the answer is done, so
-    ' the dialog's own overwrite question is answered in turn.
-    Private Shared Sub GiveFile(name As String)
-        Dialogs.Handle(Function(f)
-                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = name
-                           f.BeginInvoke(New MethodInvoker(Sub() If Not Dialogs.Click(f, "Open") Then Dialogs.Click(f, "Save")))
-                           Return True
-                       End Function)
-    End Sub
-
     ' A new Effects Manager in a new folder, made through the program's New tool.
     Private Shared Function NewEM() As String
         Dim file = IO.Path.Combine(NewFolder(), "em.efx")
-        GiveFile(file)
+        Dialogs.GiveFile(file)
         ClickTool("MnuFXGEMNew")
         Return file
     End Function
 
     Private Shared Sub OpenEM(file As String)
-        GiveFile(file)
+        Dialogs.GiveFile(file)
         ClickTool("MnuFXGEMOpen")
     End Sub
 
@@ -141,12 +130,12 @@ Public Class EffectsManagerJobTests
                 Dim old = OldEM()
                 Dim converted = IO.Path.Combine(NewFolder(), "new.efx")
                 Dialogs.Reset()
-                GiveFile(old) : Dialogs.Press("OK") : Dialogs.Press("No")
+                Dialogs.GiveFile(old) : Dialogs.Press("OK") : Dialogs.Press("No")
                 ClickTool("MnuFXGEMOpen")
-                GiveFile(old) : Dialogs.Press("OK") : Dialogs.Press("Yes") : GiveFile(old) : Dialogs.Press("Yes") : Dialogs.Press("OK")
+                Dialogs.GiveFile(old) : Dialogs.Press("OK") : Dialogs.Press("Yes") : Dialogs.GiveFile(old) : Dialogs.Press("Yes") : Dialogs.Press("OK")
                 ClickTool("MnuFXGEMOpen")
                 Assert.Same(shown, globals.gridDataTable)
-                GiveFile(old) : Dialogs.Press("OK") : Dialogs.Press("Yes") : GiveFile(converted)
+                Dialogs.GiveFile(old) : Dialogs.Press("OK") : Dialogs.Press("Yes") : Dialogs.GiveFile(converted)
                 ClickTool("MnuFXGEMOpen")
                 Assert.Contains("Obsolete file warning: The Selected Effects Manager is from show Director 5." & vbCr & "Do you want to convert it now ?" & vbCr & vbCr & "If you choose yes, you will be prompted for a new filename", Dialogs.Seen)
                 Assert.Contains("FXGEN: Impossible to convert a file on itlself. please Select a different filename", Dialogs.Seen)
@@ -207,7 +196,7 @@ Public Class EffectsManagerJobTests
                 NewEM()
                 AddRow("EFFECTTYPE", "Kept")
                 Dim copy = IO.Path.Combine(NewFolder(), "copy.efx")
-                GiveFile(copy)
+                Dialogs.GiveFile(copy)
                 ClickTool("MnuFXGEMSaveAs")
                 OpenEM(copy)
                 Assert.Equal("Kept", Cells(Rows(0), "EFFECTTYPE"))
@@ -225,7 +214,7 @@ Public Class EffectsManagerJobTests
                 NewEM()
                 AddRow("EFFECTTYPE", "Willow")
                 Dim xls = IO.Path.Combine(NewFolder(), "em.xls")
-                GiveFile(xls)
+                Dialogs.GiveFile(xls)
                 ClickTool("MnuFXGEMExportExcel")
                 Dim text = IO.File.ReadAllText(xls)
                 Assert.Contains(">EFFECTTYPE<", text)
@@ -245,7 +234,7 @@ Public Class EffectsManagerJobTests
                 View.CurrentCell = View.Rows(1).Cells(1)
                 Dim out = IO.Path.Combine(NewFolder(), "sd5.efx")
                 Dialogs.Reset()
-                GiveFile(out)
+                Dialogs.GiveFile(out)
                 ClickTool("MnuFXGEMExport505")
                 Assert.Single(Dialogs.Seen)
                 Assert.StartsWith("Error: ", Dialogs.Seen(0))

@@ -95,6 +95,16 @@ Public Module Program
         Return Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "fxgen-" & Guid.NewGuid().ToString("N"))).FullName
     End Function
 
+    ''' <summary>Every control inside c, depth first.</summary>
+    Public Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
+        For Each child As Control In c.Controls
+            Yield child
+            For Each inner In Descendants(child)
+                Yield inner
+            Next
+        Next
+    End Function
+
     ''' <summary>Lets queued window messages run, as the user's pause between two steps does.</summary>
     Public Sub Pump()
         For i = 1 To 5

@@ -274,15 +274,6 @@ Public Class ViewerJobTests
         grid.CommitEdit(editor)
     End Sub
 
-    Private Shared Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
-        For Each child As Control In c.Controls
-            Yield child
-            For Each inner In Descendants(child)
-                Yield inner
-            Next
-        Next
-    End Function
-
     ' A click on a library tree node: the tree stand-in's mouse press selects the node, then raises
     ' NodeMouseClick (the form's tree has no window handle after the start closed it, so this
     ' takes the stand-in's own event path).
