@@ -298,7 +298,7 @@ Module DbManagement
                                         ' Same seconds-and-frames packing as the export, e.g. 1100
                                         ' ms gives "103". vc1 is a Byte, so 256 s or more throws.
                                         vc1 = res \ 1000
-                                        vc2 = (res Mod 1000 * 30) \ 1000
+                                        vc2 = ((res Mod 1000) * 30) \ 1000
                                         If (vc2 < 10) Then
                                             durstring = (vc1 & "0" & vc2)
                                         Else
@@ -395,7 +395,7 @@ Module DbManagement
                                     Dim res As Integer
                                     res = d1
                                     vc1 = res \ 1000
-                                    vc2 = (res Mod 1000 * 30) \ 1000
+                                    vc2 = ((res Mod 1000) * 30) \ 1000
                                     If (vc2 < 10) Then
                                         durstring = (vc1 & "0" & vc2)
                                     Else

@@ -337,6 +337,7 @@ Module EffectsManagement
         Loop
         newpattern.Name = messages.getMessage("FXGUnnamedPattern") & " " & cont
         currentPattern = newpattern
+        elementToTest = "PATTERN"
         currentLibrary.PatternLibrary.AddPattern(currentPattern)
         frmMain.Library_tree.GetNodeByKey("PATTERNS").Nodes.Add(currentPattern.Name, currentPattern.Name)
         frmMain.Library_tree.GetNodeByKey(currentPattern.Name).Image = Icons.getBitmap("ICO_PATTERN")

@@ -99,7 +99,7 @@ Partial Class frm_EmFromLibrary
         Me.txt_Adur.Name = "txt_Adur"
         Me.txt_Adur.Size = New System.Drawing.Size(315, 20)
         Me.txt_Adur.TabIndex = 1
-        Me.txt_Adur.Text = "2000,2500,3000,3000,3250,3500,4000,5000,7000" & ChrW(160)
+        Me.txt_Adur.Text = "2000,2500,3000,3000,3250,3500,4000,5000,7000"
         '
         'txt_Acal
         '

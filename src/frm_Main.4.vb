@@ -217,8 +217,11 @@ Partial Public Class frm_Main
                     .ShowDialog(Me)
                     If sw.FileName <> "" Then
                         Try
-                            ' The Effects Manager file is copied as it is on disk. Edits still
-                            ' pending in the grid are not written by this step.
+                            ' Edits still pending in the grid are written first, as Open does,
+                            ' so the copy holds what the grid shows.
+                            UltraGrid1.PerformAction(UltraWinGrid.UltraGridAction.ExitEditMode)
+                            UltraGrid1.UpdateData()
+                            EffectManagerfile.dataAdapter.Update(gridDataTable)
                             File.Copy(EffectManagerfile.filename, sw.FileName)
                         Catch
                             MsgBox(Err.Description)

@@ -74,8 +74,12 @@ Partial Public Class frm_Main
                         'Change its value
                         ChangedItem.Value = intToHex(testingParams(i))
 
-                        'Propagate to current effect
-                        testingParams.attachToEffect()
+                        'Propagate to the element under test
+                        If elementToTest = "EFFECT" Then
+                            testingParams.attachToEffect()
+                        Else
+                            testingParams.attachToPattern()
+                        End If
 
                         ' Only the first matching slot is changed; if no slot matches, nothing is
                         ' updated.

@@ -470,6 +470,12 @@ Public Class EffectJobTests
                 Edit("Test duration", 4500, tp)
                 Edit("Color 3", &HFF, tp)
                 Assert.Equal("FF0000", tp.FindItem("Hex value #3").Value)
+                ' A new pattern takes the test values typed next, a colour too, and the effect
+                ' keeps its own.
+                ClickTool("MnuCTFXGNewPattern")
+                Edit("Test caliber", 90, tp)
+                Edit("Color 2", &HFF00, tp)
+                Assert.Equal("90", Global.FXGEN.globals.currentPattern.GetInformationValue("TestingCaliber"))
                 NewEffect()
                 Reopened(name)
                 Assert.Equal({200, 4500, &HFF}, {CInt(tp.FindItem("Test caliber").Value), CInt(tp.FindItem("Test duration").Value), CInt(tp.FindItem("Color 3").Value)})

@@ -191,15 +191,18 @@ Public Class EffectsManagerJobTests
     End Sub
 
     <Fact>
-    Public Sub SaveAsWritesACopyOfTheOpenFile()
+    Public Sub SaveAsWritesACopyOfTheOpenFileWithWhatTheGridShows()
         Run(Sub()
+                NewLibraryWithEffect()
                 NewEM()
-                AddRow("EFFECTTYPE", "Kept")
+                Dim row = AddRow("REF", "Kept")
+                View.CurrentCell = ViewRow(row).Cells(1)
+                ClickTool("MnuFXGEMAssign")
                 Dim copy = IO.Path.Combine(NewFolder(), "copy.efx")
                 Dialogs.GiveFile(copy)
                 ClickTool("MnuFXGEMSaveAs")
                 OpenEM(copy)
-                Assert.Equal("Kept", Cells(Rows(0), "EFFECTTYPE"))
+                Assert.Equal("Kept|" & globals.currentEffect.Name, Cells(Rows(0), "REF", "EFFECTTYPE"))
             End Sub)
     End Sub
 
@@ -223,6 +226,18 @@ Public Class EffectsManagerJobTests
             End Sub)
     End Sub
 
+    ' The Effects table of a file in the Show Director format, in EffectId order.
+    Private Shared Function Effects510(file As String) As DataTable
+        Dim t As New DataTable
+        Using conn = Connect(file)
+            conn.Open()
+            Dim cmd = conn.CreateCommand()
+            cmd.CommandText = "SELECT * FROM Effects ORDER BY EffectId"
+            t.Load(cmd.ExecuteReader())
+        End Using
+        Return t
+    End Function
+
     <Fact>
     Public Sub ExportFor510WritesTheConvertedEffectsThenFailsToStartDbfix()
         Run(Sub()
@@ -238,14 +253,7 @@ Public Class EffectsManagerJobTests
                 ClickTool("MnuFXGEMExport505")
                 Assert.Single(Dialogs.Seen)
                 Assert.StartsWith("Error: ", Dialogs.Seen(0))
-                Dim t As New DataTable
-                Using conn = Connect(out)
-                    conn.Open()
-                    Dim cmd = conn.CreateCommand()
-                    cmd.CommandText = "SELECT * FROM Effects"
-                    t.Load(cmd.ExecuteReader())
-                End Using
-                Assert.Equal("0|Comet|215|7", Cells(t.Rows(0), "EffectId", "TYPE", "DUR", "PFT"))
+                Assert.Equal("0|Comet|215|7", Cells(Effects510(out).Rows(0), "EffectId", "TYPE", "DUR", "PFT"))
             End Sub)
     End Sub
 
@@ -284,15 +292,15 @@ Public Class EffectsManagerJobTests
                                       d.RadioButton2.Checked = True
                                   End Sub)
                 ' The dialog is closed once Create has finished (the fill lets the answers run
-                ' while it works).
+                ' while it works); a message Create shows on the way is answered OK.
                 Dim tries = 0
                 Dim closer As Func(Of Form, Boolean) = Nothing
                 closer = Function(f)
-                             Dim d = DirectCast(f, frm_EmFromLibrary)
+                             Dim d = TryCast(f, frm_EmFromLibrary)
                              tries += 1
-                             If tries < 100 AndAlso (Not d.btn_create.Enabled OrElse d.ProgressBar1.Value = 0) Then
+                             If d Is Nothing OrElse (tries < 100 AndAlso (Not d.btn_create.Enabled OrElse d.ProgressBar1.Value = 0)) Then
                                  Dialogs.Handle(closer)
-                                 Return True
+                                 Return d IsNot Nothing OrElse Dialogs.Click(f, "OK")
                              End If
                              bar = d.ProgressBar1.Value
                              f.Close()
@@ -305,6 +313,18 @@ Public Class EffectsManagerJobTests
                 OpenEM(file)
                 Assert.Equal({shell & "|50|2000", shell & "|75|3000", "PATTERN|100|2500"},
                              Rows.Cast(Of DataRow)().Select(Function(r) Cells(r, "EFFECTTYPE", "CAL", "DUR")))
+                ' The dialog's own lists in the Show Director format: every pair, each duration
+                ' as seconds then frames.
+                Dim sd = IO.Path.Combine(NewFolder(), "sd.efx")
+                tries = 0
+                CreateFromLibrary(Sub(d)
+                                      d.txt_filename.Text = sd
+                                      d.RadioButton1.Checked = True
+                                  End Sub)
+                Dialogs.Handle(closer)
+                ClickTool("MnuFXGEMNewFromLibrary")
+                Assert.Equal({"200", "215", "300", "300", "307", "315", "400", "500", "700", "215", "215", "300", "307", "315", "400"},
+                             Effects510(sd).Rows.Cast(Of DataRow)().Select(Function(r) Convert.ToString(r("DUR"))))
             End Sub)
     End Sub
 
