@@ -99,6 +99,25 @@ Public Class EffectsManagerJobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub OpeningAnotherFileInTheShownWindowShowsItsRowsEvenInAShortPane()
+        Run(Sub() Shown(Sub()
+                            Dim other = NewEM()
+                            AddRow("EFFECTTYPE", "Other")
+                            AddRow("EFFECTTYPE", "Last")
+                            NewEM()
+                            For Each name In {"A", "B", "C"}
+                                AddRow("EFFECTTYPE", name)
+                            Next
+                            ShortenArea(Main.UltraGrid1)
+                            Dialogs.Reset()
+                            OpenEM(other)
+                            Assert.Empty(Dialogs.Seen)
+                            Assert.Equal({"Other", "Last"}, Rows.Cast(Of DataRow)().Select(Function(r) Cells(r, "EFFECTTYPE")))
+                            Assert.True(Main.UltraGrid1.Visible)
+                        End Sub))
+    End Sub
+
     ' A connection to a database file through the program's own Jet connection.
     Private Shared Function Connect(file As String) As DbConnection
         Return DirectCast(New DataBasesManagement(file, DataBasesManagement.SD_DatabaseTypes.EFFECTMANAGER).connection, DbConnection)

@@ -90,6 +90,41 @@ Public Module Program
         Next
     End Function
 
+    ''' <summary>
+    ''' Runs the steps with the main window, which the key check closed at the start, shown at
+    ''' 1280×900 in the layout it starts with (default.fxl, opened through Open Layout), then
+    ''' closes it again, its window handles gone as the check left them. Mono raises Load for each
+    ''' new window handle of a form, so the program's Load, which ran at the start, is taken off.
+    ''' </summary>
+    Public Sub Shown(steps As Action)
+        Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), ComponentModel.EventHandlerList)
+        events.RemoveHandler(key, events(key))
+        Try
+            Main.Show()
+            Main.Bounds = New Rectangle(0, 0, 1280, 900)
+            Dialogs.GiveFile(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "resources", "fxg layouts", "default.fxl"))
+            ClickTool("MnuFXGOpenLayout")
+            Pump()
+            steps()
+        Finally
+            Main.Hide()
+            GetType(Control).GetMethod("DestroyHandle", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, Nothing)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drags the splitter of the docked area holding c until the area is 85 px high, as the
+    ''' designer made the Effects Manager's: a grid there shows no whole row.
+    ''' </summary>
+    Public Sub ShortenArea(c As Control)
+        Do Until TypeOf c Is Infragistics.Win.UltraWinDock.WindowDockingArea
+            c = c.Parent
+        Loop
+        c.Height = 85
+        Pump()
+    End Sub
+
     ''' <summary>A new empty folder for a test's files.</summary>
     Public Function NewFolder() As String
         Return Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "fxgen-" & Guid.NewGuid().ToString("N"))).FullName

@@ -29,19 +29,22 @@ Public Class SortJobTests
 
     <Fact>
     Public Sub OpenSortFileShowsItsSortsInTheGridAndTheirNamesInTheSortList()
-        Run(Sub()
-                Dim dir = NewFolder()
-                Dim file = IO.Path.Combine(dir, "show.esr")
-                NewSortFile(file)
-                AddSort("Dur up cal down", DurUpCalDown)
-                NewSortFile(IO.Path.Combine(dir, "other.esr"))
+        ' In the shown window, with the sort grid's pane dragged short.
+        Run(Sub() Shown(Sub()
+                            Dim dir = NewFolder()
+                            Dim file = IO.Path.Combine(dir, "show.esr")
+                            NewSortFile(file)
+                            ShortenArea(Main.UltraGrid2)
+                            AddSort("Dur up cal down", DurUpCalDown)
+                            AddSort("None")
+                            NewSortFile(IO.Path.Combine(dir, "other.esr"))
 
-                OpenSortFile(file)
+                            OpenSortFile(file)
 
-                Assert.Equal({"Dur up cal down CAL=-2 DUR=1"}, SortRows())
-                Assert.Equal({"Dur up cal down"}, SortNames())
-                Assert.True(Main.UltraToolbarsManager1.Toolbars("FSToolbar").Visible)
-            End Sub)
+                            Assert.Equal({"Dur up cal down CAL=-2 DUR=1", "None"}, SortRows())
+                            Assert.Equal({"Dur up cal down", "None"}, SortNames())
+                            Assert.True(Main.UltraToolbarsManager1.Toolbars("FSToolbar").Visible)
+                        End Sub))
     End Sub
 
     <Fact>

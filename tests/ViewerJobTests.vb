@@ -191,6 +191,38 @@ Public Class ViewerJobTests
                               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub DefaultLayoutGivesThePanesRoomAndEveryShippedLayoutShowsTheViewerButtons()
+        Run(Sub() Shown(Sub()
+                            ' Under each grid's headers: its filter row, its add-row and five rows.
+                            For Each grid In {Main.UltraGrid1, Main.UltraGrid2}
+                                Dim v = grid.Controls.OfType(Of DataGridView)().First()
+                                Assert.InRange(v.ClientSize.Height - v.ColumnHeadersHeight - SystemInformation.HorizontalScrollBarHeight, 7 * v.RowTemplate.Height, Integer.MaxValue)
+                            Next
+                            For Each tree In {Main.Library_tree, Main.Components_Tree, Main.Layers_Tree}
+                                Assert.InRange(tree.VisibleCount, 10, Integer.MaxValue)
+                            Next
+                            ' Eight rows of the property grid, as high as the open effect's rows.
+                            NewEffect(100, 2000)
+                            Main.PropertyGrid.propertyGrid.Refresh()
+                            Dim list = Main.PropertyGrid.propertyGrid.Controls.OfType(Of Panel)().First()
+                            Dim tops = list.Controls.OfType(Of Label)().Where(Function(l) l.Name = "caption").Select(Function(l) l.Top).OrderBy(Function(t) t).ToList()
+                            Assert.InRange(list.ClientSize.Height, 8 * (tops(1) - tops(0)), Integer.MaxValue)
+                            ' The viewer's five buttons lie within its status bar, and the bar within the viewer.
+                            Dim buttonsShow = Sub()
+                                                  Dim bar = Main.TestViewerControl1.Controls.OfType(Of UltraStatusBar)().Single()
+                                                  Assert.True(Main.TestViewerControl1.ClientRectangle.Contains(bar.Bounds))
+                                                  Assert.All(bar.Items.Cast(Of ToolStripItem)(), Sub(panel) Assert.True(panel.Placement = ToolStripItemPlacement.Main AndAlso bar.ClientRectangle.Contains(panel.Bounds), panel.Text))
+                                              End Sub
+                            buttonsShow()
+                            For Each tool In {"MnuFXGLayout1", "MnuFXGLayout2", "MnuFXGLayout3"}
+                                ClickTool(tool)
+                                Pump()
+                                buttonsShow()
+                            Next
+                        End Sub))
+    End Sub
+
     ' ---- Pane captions ----
 
     <Fact>

@@ -40,6 +40,10 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Sub New()
             View = New GridView(Me) With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False,
                 .AllowUserToDeleteRows = False, .RowHeadersWidth = 24}
+            ' Mono's DataGridView fails to move to a row while no whole row is shown (it scrolls from
+            ' row -1), so the view keeps room for its headers, a row and a scroll bar; a shorter
+            ' pane clips it.
+            View.MinimumSize = New Size(0, View.ColumnHeadersHeight + View.RowTemplate.Height + SystemInformation.HorizontalScrollBarHeight)
             DisplayLayout = New UltraGridLayout(Me)
             Controls.Add(View)
             AddHandler View.CellValueChanged, AddressOf ViewCellValueChanged

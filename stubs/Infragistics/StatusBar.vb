@@ -66,6 +66,8 @@ Namespace Infragistics.Win.UltraWinStatusBar
 
         Public Sub New()
             Panels = New UltraStatusPanelsCollection(Me)
+            ' Panels wrap onto further lines where the bar is narrower than they are.
+            LayoutStyle = ToolStripLayoutStyle.Flow
         End Sub
 
         Public ReadOnly Property Panels As UltraStatusPanelsCollection
