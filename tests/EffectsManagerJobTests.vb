@@ -317,9 +317,14 @@ Public Class EffectsManagerJobTests
                 closer = Function(f)
                              Dim d = TryCast(f, frm_EmFromLibrary)
                              tries += 1
-                             If d Is Nothing OrElse (tries < 100 AndAlso (Not d.btn_create.Enabled OrElse d.ProgressBar1.Value = 0)) Then
+                             If d Is Nothing Then
+                                 ' a message of Create's
                                  Dialogs.Handle(closer)
-                                 Return d IsNot Nothing OrElse Dialogs.Click(f, "OK")
+                                 Return Dialogs.Click(f, "OK")
+                             End If
+                             If tries < 100 AndAlso (Not d.btn_create.Enabled OrElse d.ProgressBar1.Value = 0) Then
+                                 Dialogs.Handle(closer)
+                                 Return True
                              End If
                              bar = d.ProgressBar1.Value
                              f.Close()
