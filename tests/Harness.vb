@@ -91,23 +91,26 @@ Public Module Program
     End Function
 
     ''' <summary>
-    ''' Runs the steps with the main window, which the key check closed at the start, shown at
-    ''' 1280×900 in the layout it starts with (default.fxl, opened through Open Layout), then
-    ''' closes it again, its window handles gone as the check left them. Mono raises Load for each
-    ''' new window handle of a form, so the program's Load, which ran at the start, is taken off.
+    ''' Runs the steps with the main window, which the key check closed at the start, shown at the
+    ''' size it opens with in the layout it starts with (default.fxl, opened through Open Layout),
+    ''' then closes it again at that size, its window handles gone as the check left them. Mono
+    ''' raises Load for each new window handle of a form, so the program's Load, which ran at the
+    ''' start, is taken off.
     ''' </summary>
     Public Sub Shown(steps As Action)
         Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), ComponentModel.EventHandlerList)
         events.RemoveHandler(key, events(key))
+        Dim start = Main.Size
         Try
             Main.Show()
-            Main.Bounds = New Rectangle(0, 0, 1280, 900)
+            Main.Location = Point.Empty
             Dialogs.GiveFile(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "resources", "fxg layouts", "default.fxl"))
             ClickTool("MnuFXGOpenLayout")
             Pump()
             steps()
         Finally
+            Main.Size = start
             Main.Hide()
             GetType(Control).GetMethod("DestroyHandle", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, Nothing)
         End Try

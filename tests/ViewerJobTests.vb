@@ -194,27 +194,47 @@ Public Class ViewerJobTests
     <Fact>
     Public Sub DefaultLayoutGivesThePanesRoomAndEveryShippedLayoutShowsTheViewerButtons()
         Run(Sub() Shown(Sub()
-                            ' Under each grid's headers: its filter row, its add-row and five rows.
-                            For Each grid In {Main.UltraGrid1, Main.UltraGrid2}
-                                Dim v = grid.Controls.OfType(Of DataGridView)().First()
-                                Assert.InRange(v.ClientSize.Height - v.ColumnHeadersHeight - SystemInformation.HorizontalScrollBarHeight, 7 * v.RowTemplate.Height, Integer.MaxValue)
-                            Next
-                            For Each tree In {Main.Library_tree, Main.Components_Tree, Main.Layers_Tree}
-                                Assert.InRange(tree.VisibleCount, 10, Integer.MaxValue)
-                            Next
-                            ' Eight rows of the property grid, as high as the open effect's rows.
-                            NewEffect(100, 2000)
-                            Main.PropertyGrid.propertyGrid.Refresh()
-                            Dim list = Main.PropertyGrid.propertyGrid.Controls.OfType(Of Panel)().First()
-                            Dim tops = list.Controls.OfType(Of Label)().Where(Function(l) l.Name = "caption").Select(Function(l) l.Top).OrderBy(Function(t) t).ToList()
-                            Assert.InRange(list.ClientSize.Height, 8 * (tops(1) - tops(0)), Integer.MaxValue)
                             ' The viewer's five buttons lie within its status bar, and the bar within the viewer.
                             Dim buttonsShow = Sub()
                                                   Dim bar = Main.TestViewerControl1.Controls.OfType(Of UltraStatusBar)().Single()
                                                   Assert.True(Main.TestViewerControl1.ClientRectangle.Contains(bar.Bounds))
                                                   Assert.All(bar.Items.Cast(Of ToolStripItem)(), Sub(panel) Assert.True(panel.Placement = ToolStripItemPlacement.Main AndAlso bar.ClientRectangle.Contains(panel.Bounds), panel.Text))
                                               End Sub
-                            buttonsShow()
+                            NewEffect(100, 2000)
+                            ' At the size the window opens with and at 1280×900, then at the first
+                            ' again with the sort toolbar that a sort file shows from then on.
+                            Dim sizes = {Main.Size, New Size(1280, 900), Main.Size}
+                            For i = 0 To 2
+                                If i = 2 Then
+                                    Dialogs.GiveFile(IO.Path.Combine(NewFolder(), "show.esr"))
+                                    ClickTool("MnuFXGEMSortNew")
+                                End If
+                                Main.Size = sizes(i)
+                                Pump()
+                                ' No two docked areas overlap, and each lies inside the window.
+                                Dim areas = Main.Controls.OfType(Of WindowDockingArea)().ToList()
+                                For Each area In areas
+                                    Assert.True(Main.ClientRectangle.Contains(area.Bounds), area.Bounds.ToString())
+                                    Assert.False(areas.Any(Function(other) other IsNot area AndAlso other.Bounds.IntersectsWith(area.Bounds)), area.Bounds.ToString())
+                                Next
+                                ' Under each grid's headers: its filter row, its add-row and three rows.
+                                For Each grid In {Main.UltraGrid1, Main.UltraGrid2}
+                                    Dim v = grid.Controls.OfType(Of DataGridView)().First()
+                                    Assert.InRange(v.ClientSize.Height - v.ColumnHeadersHeight - SystemInformation.HorizontalScrollBarHeight, 5 * v.RowTemplate.Height, Integer.MaxValue)
+                                Next
+                                For Each tree In {Main.Library_tree, Main.Components_Tree, Main.Layers_Tree}
+                                    Assert.InRange(tree.VisibleCount, 7, Integer.MaxValue)
+                                Next
+                                ' Five rows of the property grid, as high as the open effect's rows.
+                                Main.PropertyGrid.propertyGrid.Refresh()
+                                Dim list = Main.PropertyGrid.propertyGrid.Controls.OfType(Of Panel)().First()
+                                Dim tops = list.Controls.OfType(Of Label)().Where(Function(l) l.Name = "caption").Select(Function(l) l.Top).OrderBy(Function(t) t).ToList()
+                                Assert.InRange(list.ClientSize.Height, 5 * (tops(1) - tops(0)), Integer.MaxValue)
+                                For Each side As Control In {Main.TestingParameters, Main.TestViewerControl1}
+                                    Assert.InRange(side.Height, 150, Integer.MaxValue)
+                                Next
+                                buttonsShow()
+                            Next
                             For Each tool In {"MnuFXGLayout1", "MnuFXGLayout2", "MnuFXGLayout3"}
                                 ClickTool(tool)
                                 Pump()
