@@ -30,7 +30,7 @@ Module EMFunctions
             Case Else
                 selectedColumns = selectedCols(globals.frmMain.UltraGrid1.Selected)
                 ' Equal counts mean at most one selected cell per column. Each cell's text then
-                ' fills its column in every unfiltered row.
+                ' fills its column in every unfiltered row from the cell's row to the end.
                 If globals.frmMain.UltraGrid1.Selected.Cells.Count = selectedColumns.Count Then
                     If MsgBox("Do you want to set all the rows from here to the end to the selected row values?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Warning") = MsgBoxResult.Yes Then
 
@@ -41,7 +41,7 @@ Module EMFunctions
 
                             For Each rrr As UltraGridRow In globals.frmMain.UltraGrid1.Rows
 
-                                If rrr.IsFilteredOut = False Then
+                                If rrr.IsFilteredOut = False And rrr.Index >= globals.frmMain.UltraGrid1.Selected.Cells(j).Row.Index Then
                                     changeFieldValue(rrr.Index, globals.frmMain.UltraGrid1.Selected.Cells(j).Column.Header.Caption, val)
                                 End If
 
@@ -65,7 +65,7 @@ Module EMFunctions
         Dim v As DataRow
         v = globals.gridDataTable.Rows(globals.frmMain.UltraGrid1.Selected.Rows(0).Index)
         For Each rrr As UltraGridRow In globals.frmMain.UltraGrid1.Rows
-            If rrr.IsFilteredOut = False Then
+            If rrr.IsFilteredOut = False And rrr.Index >= globals.frmMain.UltraGrid1.Selected.Rows(0).Index Then
                 changeRowValue(rrr.Index, v)
             End If
         Next

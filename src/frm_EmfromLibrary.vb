@@ -126,12 +126,12 @@ Public Class frm_EmFromLibrary
             Else
                 ' File.Copy without overwrite throws if the target exists, so the old file is
                 ' removed first.
-                If System.IO.File.Exists(txt_filename.Text) Then
-                    System.IO.File.Delete(txt_filename.Text)
-                End If
-
-                Dim sourcedb As String = Mid(txt_filename.Text, 1, txt_filename.Text.Length - 3) + ".ldb"
                 Try
+                    If System.IO.File.Exists(txt_filename.Text) Then
+                        System.IO.File.Delete(txt_filename.Text)
+                    End If
+
+                    Dim sourcedb As String = Mid(txt_filename.Text, 1, txt_filename.Text.Length - 3) + ".ldb"
                     System.IO.File.Copy(Path.AppPath() & "\resources\templates\efx.dt", txt_filename.Text)
                 Catch
                     MsgBox("The file is currently in use by another process or you don't have the rights to perform this operation." & vbCrLf & _

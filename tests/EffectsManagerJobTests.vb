@@ -190,6 +190,7 @@ Public Class EffectsManagerJobTests
                 Dim a = AddRow("EFFECTTYPE", "A")
                 Dim b = AddRow("EFFECTTYPE", "B")
                 Dim c = AddRow("EFFECTTYPE", "Cx")
+                Dim d = AddRow("EFFECTTYPE", "Ad")
                 TypeInto(ViewRow(a), "CAL", "50")
                 View.ClearSelection()
                 ViewRow(a).Selected = True
@@ -206,6 +207,19 @@ Public Class EffectsManagerJobTests
                 ClickTool("MnuFXGEMFilldown")
                 Assert.Equal("A|60", Cells(b, "EFFECTTYPE", "CAL"))
                 Assert.Equal("Cx|0", Cells(c, "EFFECTTYPE", "CAL"))
+                ' From a row (or a cell) in the middle, only the rows below take its values.
+                TypeInto(ViewRow(b), "CAL", "80")
+                View.ClearSelection()
+                ViewRow(b).Selected = True
+                Dialogs.Press("Yes")
+                ClickTool("MnuFXGEMFilldown")
+                Assert.Equal({"A|60", "A|80"}, {Cells(a, "EFFECTTYPE", "CAL"), Cells(d, "EFFECTTYPE", "CAL")})
+                TypeInto(ViewRow(b), "CAL", "90")
+                View.ClearSelection()
+                ViewRow(b).Cells(View.Columns("CAL").Index).Selected = True
+                Dialogs.Press("Yes")
+                ClickTool("MnuFXGEMFilldown")
+                Assert.Equal({"60", "90"}, {Cells(a, "CAL"), Cells(d, "CAL")})
             End Sub)
     End Sub
 
@@ -337,6 +351,20 @@ Public Class EffectsManagerJobTests
                 OpenEM(file)
                 Assert.Equal({shell & "|50|2000", shell & "|75|3000", "PATTERN|100|2500"},
                              Rows.Cast(Of DataRow)().Select(Function(r) Cells(r, "EFFECTTYPE", "CAL", "DUR")))
+                ' Create in the second format with no file chosen: the retry message, and the
+                ' button can be pressed again.
+                Dim enabled = False
+                Dialogs.Reset()
+                CreateFromLibrary(Sub(d) d.RadioButton2.Checked = True)
+                Dialogs.Press("OK")
+                Dialogs.Handle(Function(f)
+                                   enabled = DirectCast(f, frm_EmFromLibrary).btn_create.Enabled
+                                   f.Close()
+                                   Return True
+                               End Function)
+                ClickTool("MnuFXGEMNewFromLibrary")
+                Assert.Single(Dialogs.Seen.Where(Function(m) m.StartsWith("FXGEN: The file is currently in use")))
+                Assert.True(enabled)
                 ' The dialog's own lists in the Show Director format: every pair, each duration
                 ' as seconds then frames.
                 Dim sd = IO.Path.Combine(NewFolder(), "sd.efx")
