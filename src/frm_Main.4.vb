@@ -222,7 +222,9 @@ Partial Public Class frm_Main
                             UltraGrid1.PerformAction(UltraWinGrid.UltraGridAction.ExitEditMode)
                             UltraGrid1.UpdateData()
                             EffectManagerfile.dataAdapter.Update(gridDataTable)
-                            File.Copy(EffectManagerfile.filename, sw.FileName)
+                            ' An overwrite the prompt confirmed replaces another file; the open file
+                            ' itself is not copied over itself, which would empty it.
+                            File.Copy(EffectManagerfile.filename, sw.FileName, sw.FileName <> EffectManagerfile.filename)
                         Catch
                             MsgBox(Err.Description)
                         End Try
@@ -267,7 +269,7 @@ Partial Public Class frm_Main
                 Dim sw As New OpenFileDialog()
                 With sw
                     .Filter = messages.getMessage("FXGMSGFilterEMFiles") & " (*.efx)|*.efx"
-                    .Title = messages.getMessage("TitlesOpenEM") & " (*.efx)|*.efx"
+                    .Title = messages.getMessage("TitlesOpenEM")
                     .CheckFileExists = True
                     .CheckPathExists = True
                     .ValidateNames = True
@@ -670,7 +672,7 @@ Partial Public Class frm_Main
                 Else
                     Dim key As String = Library_tree.SelectedNode.Key
                     If (Not (key = "EFFECTS")) And _
-                        (Not (key = "PATTERNS")) Then
+                        (Not (key = "PATTERNS")) And (Not (key = "ROOT")) Then
                         If MsgBox(messages.getMessage("FXGMSG_SelectToDelete") & vbCr & key & "?", _
                                 MsgBoxStyle.Information + MsgBoxStyle.YesNo, _
                                 messages.getMessage("TitlesDeleteEffect")) = MsgBoxResult.Yes Then
@@ -697,7 +699,7 @@ Partial Public Class frm_Main
                     Exit Sub
                 End If
                 key = Library_tree.SelectedNode.Key
-                If (Not (key = "EFFECTS")) And (Not (key = "PATTERNS")) Then
+                If (Not (key = "EFFECTS")) And (Not (key = "PATTERNS")) And (Not (key = "ROOT")) Then
                     ' Any item not under PATTERNS is duplicated as an effect.
                     If Library_tree.SelectedNode.Parent.Key <> "PATTERNS" Then
                         myNewShell = EffectsManagement.duplicateEffect(currentLibrary.ShellLibrary.GetShell(key))
@@ -865,6 +867,11 @@ Partial Public Class frm_Main
                 Dim fx As New fxFile
                 Dim sw As New SaveFileDialog()
                 Dim ed As New EffectDescription
+                ' Only an effect or a pattern is exported; the root and group nodes hold none.
+                If Library_tree.SelectedNode Is Nothing OrElse Library_tree.SelectedNode.Parent Is Nothing OrElse Library_tree.SelectedNode.Parent.Key = "ROOT" Then
+                    Beep()
+                    Exit Sub
+                End If
                 With sw
                     If Library_tree.SelectedNode.Parent.Text = "EFFECTS" Then
                         ' The proposed file name is the node text passed through cleanName.
@@ -1036,9 +1043,9 @@ Partial Public Class frm_Main
             Case "MnuFXGUserGuide"
                 ' Set up the process I want to activate
                 Dim processName As New Process
-                ' The help file is given by a relative name, so it is resolved against the
-                ' process's current directory. Failure to open it shows the error.
-                processName.StartInfo.FileName = "fxgen.chm"
+                ' The help file is looked for in the program's folder. Failure to open it shows the
+                ' error.
+                processName.StartInfo.FileName = Path.AppPath() & "\fxgen.chm"
                 Try
                     processName.Start()
                 Catch ex As Exception

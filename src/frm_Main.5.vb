@@ -113,7 +113,7 @@ Partial Public Class frm_Main
 
         Catch
             MsgBox("Rename Operation Failed" & Chr(13) & "Please do not change node while renaming.")
-            Layers_Tree.SelectedNode.Text = TempLabel
+            oNode.Text = TempLabel
         End Try
 
 
@@ -234,8 +234,8 @@ Partial Public Class frm_Main
             End If
             currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)).name = CStr(Layers_Tree.SelectedNode.Text)
             libraryIsModified = True
-            If PropertyGrid.propertyGrid.FindItem("Layer Name") Is Nothing Then
-                MsgBox("FXGMSGInvalidProperty", CType(MsgBoxStyle.CRITICAL + MsgBoxStyle.OKOnly, MsgBoxStyle), messages.getMessage("TitlesError"))
+            If PropertyGrid.propertyGrid.FindItem(messages.getMessage("PILayerName")) Is Nothing Then
+                MsgBox(messages.getMessage("FXGMSGInvalidProperty"), CType(MsgBoxStyle.CRITICAL + MsgBoxStyle.OKOnly, MsgBoxStyle), messages.getMessage("TitlesError"))
             Else
                 PropertyGrid.propertyGrid.FindItem(messages.getMessage("PILayerName")).value = CStr(Layers_Tree.SelectedNode.Text)
             End If
@@ -251,11 +251,11 @@ Partial Public Class frm_Main
         'Before editing a tree label, we save text of the selected node
         Try
 
+            ' TempLabel keeps the label from before the edit, which AfterLabelEdit puts back when
+            ' the rename is refused or fails.
+            TempLabel = CType(Layers_Tree.SelectedNode, PureComponents.TreeView.Node).Text
             If CDbl(Layers_Tree.SelectedNode.Key) = 0 Then
                 Beep()
-                ' TempLabel is captured here only for layer 0, the only layer whose rename is
-                ' refused in AfterLabelEdit.
-                TempLabel = CType(Layers_Tree.SelectedNode, PureComponents.TreeView.Node).Text
             End If
         Catch
             MsgBox("Rename Operation Failed" & Chr(13) & "Please do not change node while renaming.")
@@ -417,7 +417,7 @@ Partial Public Class frm_Main
         If needsUpdate(e) Then
             ' A navigation key on a row with an empty NAME is refused. Focus goes back to the name
             ' cell until a name is entered.
-            If UltraGrid2.Rows(UltraGrid2.DisplayLayout.ActiveRow.Index).Cells.Item("NAME").Text = "" Then
+            If UltraGrid2.DisplayLayout.ActiveRow IsNot Nothing AndAlso UltraGrid2.DisplayLayout.ActiveRow.Index >= 0 AndAlso UltraGrid2.Rows(UltraGrid2.DisplayLayout.ActiveRow.Index).Cells.Item("NAME").Text = "" Then
                 MsgBox(messages.getMessage("ERRSpecifyValidColumnName"))
                 UltraGrid2.ActiveCell = UltraGrid2.ActiveRow.Cells("Name")
                 UltraGrid2.PerformAction(UltraGridAction.EnterEditMode)

@@ -115,6 +115,7 @@ Partial Public Class frm_Main
         ' below.
         Dim userAnswer As Integer
         Dim mySaveDialog As SaveFileDialog
+        Dim saved As Boolean
 
         ' exit and return vbYes if library is already saved
         If libraryIsModified = False Then Return MsgBoxResult.Yes
@@ -145,7 +146,7 @@ Partial Public Class frm_Main
                     ' The dialog's result is not checked; an empty FileName is the only sign that
                     ' no file was chosen.
                     If .FileName <> "" Then
-                        currentLibrary.Save(.FileName)
+                        saved = currentLibrary.Save(.FileName)
                         ' Storing the path means later saves of this library write straight to it
                         ' without asking again.
                         currentLibraryPath = .FileName
@@ -155,9 +156,14 @@ Partial Public Class frm_Main
                 End With ' mySaveDialog
             Else
                 ' just resave with existing filename
-                currentLibrary.Save(currentLibraryPath)
+                saved = currentLibrary.Save(currentLibraryPath)
             End If
 
+            ' A save that failed is shown and answers Cancel, so the library is not dropped.
+            If Not saved Then
+                MsgBox(messages.getMessage("FXGUnableToSaveFile"), MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
+                Return MsgBoxResult.Cancel
+            End If
             Return MsgBoxResult.Yes
         End If
 
@@ -184,7 +190,8 @@ Partial Public Class frm_Main
     'This occurs when the user modifies the contents of the data grid
     Private Sub UltraGrid1_AfterRowUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles UltraGrid1.AfterRowUpdate
         ' Each Update sends every pending change in the data set, not just this row, and
-        ' RowUpdated fires once for each row written.
+        ' RowUpdated fires once for each row written. The handler is attached once per adapter.
+        RemoveHandler EffectManagerfile.dataAdapter.RowUpdated, AddressOf OnRowUpdated
         AddHandler EffectManagerfile.dataAdapter.RowUpdated, AddressOf OnRowUpdated
 
         EffectManagerfile.dataAdapter.Update(gridDataTable)
@@ -209,6 +216,7 @@ Partial Public Class frm_Main
             UltraGrid1.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode, False, False)
             ' clear badCell to prevent infinite loop
             badCell = Nothing
+            Exit Sub
         End If
 
         ' Leaving edit mode commits the typed value to the grid row before the data set is
@@ -303,6 +311,7 @@ Partial Public Class frm_Main
 
     'This occurs when the user modifies the contents of the data grid
     Private Sub UltraGrid2_AfterRowUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles UltraGrid2.AfterRowUpdate
+        RemoveHandler SortFile.dataAdapter.RowUpdated, AddressOf OnSortRowUpdated
         AddHandler SortFile.dataAdapter.RowUpdated, AddressOf OnSortRowUpdated
         SortFile.dataAdapter.Update(SortFile.dataSet)
     End Sub
@@ -426,6 +435,7 @@ Partial Public Class frm_Main
             UltraGrid2.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode, False, False)
             ' clear badCell to prevent infinite loop
             badCell = Nothing
+            Exit Sub
         End If
 
         UltraGrid2.PerformAction(UltraGridAction.ExitEditMode)

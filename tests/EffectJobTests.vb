@@ -266,6 +266,11 @@ Public Class EffectJobTests
                 ClickTool("MnuCTFXGRemoveEffect")
                 Assert.Empty(Dialogs.Seen)
                 Assert.NotNull(LibNode("PATTERNS"))
+                Click(Main.Library_tree, LibNode("ROOT"))
+                ClickTool("MnuCTFXGRemoveEffect")
+                ClickTool("MnuCTFXGDuplicate")
+                Assert.Empty(Dialogs.Seen)
+                Assert.Equal(3, Lib_().ShellLibrary.GetShellCount + Lib_().PatternLibrary.GetPatternCount)
             End Sub)
     End Sub
 
@@ -299,6 +304,28 @@ Public Class EffectJobTests
                 Assert.Contains(Dialogs.Seen, Function(m) m.Contains("Please use the property inspector"))
                 Assert.Equal(name, LayerNode(0).Text)
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RenamingALayerWithAnotherLanguageLoadedShowsTheNameInTheGrid()
+        Dim file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "resources", "languages", "FXGenMessages.fr-FR.txt")
+        IO.File.WriteAllText(file, "PILayerName=Nom du calque")
+        Try
+            Run(Sub()
+                    Global.FXGEN.globals.messages.language("fr-FR")
+                    NewLibrary()
+                    NewEffect()
+                    Dim star = AddLayer(0, "Star")
+                    Click(Main.Layers_Tree, LayerNode(star))
+                    ClickTool("MnuCTFXGRenameLayer")
+                    TypeLabel(Main.Layers_Tree, "Tail")
+                    Assert.Empty(Dialogs.Seen)
+                    Assert.Equal("Tail", Shown("Nom du calque"))
+                End Sub)
+        Finally
+            IO.File.Delete(file)
+            Run(Sub() Global.FXGEN.globals.messages.language("en-US"))
+        End Try
     End Sub
 
     <Fact>

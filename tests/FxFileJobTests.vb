@@ -122,6 +122,23 @@ Public Class FxFileJobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ExportOneWithoutAnEffectOrPatternSelectedExportsNothing()
+        Run(Sub()
+                MakeLibrary()
+                Dim file = IO.Path.Combine(NewFolder(), "group.fx")
+                Dialogs.GiveFile(file)
+                For Each nodeKey In {"EFFECTS", "ROOT"}
+                    SelectNode(Main.Library_tree.GetNodeByKey(nodeKey))
+                    ClickTool("MnuFXGExportFx")
+                Next
+                Main.Library_tree.SelectedNode = Nothing
+                ClickTool("MnuFXGExportFx")
+                Dialogs.Reset()
+                Assert.False(IO.File.Exists(file))
+            End Sub)
+    End Sub
+
     Private Shared Function MakeLibrary() As EffectLibrary
         NewLibrary()
         ClickTool("MnuCTFXGNewEffect")

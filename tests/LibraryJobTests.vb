@@ -201,6 +201,10 @@ Public Class LibraryJobTests
                 ClickTool("MnuFXGSaveLibrary")
                 Assert.Equal("Error: Unable to save the library file.", Dialogs.Seen.Single())
                 Assert.True(Modified)
+                ' Closing with Yes to saving keeps the program open when the save fails.
+                Dialogs.Press("Yes")
+                Assert.True(Closing())
+                Assert.Equal("Error: Unable to save the library file.", Dialogs.Seen.Last())
             End Sub)
     End Sub
 

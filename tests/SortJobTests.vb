@@ -103,6 +103,19 @@ Public Class SortJobTests
     End Sub
 
     <Fact>
+    Public Sub ArrowKeysInAnEmptySortGridAskForNoName()
+        ' In the shown window: the add-row is current, then no row is.
+        Run(Sub() Shown(Sub()
+                            NewSortFile(IO.Path.Combine(NewFolder(), "empty.esr"))
+                            Dialogs.Reset()
+                            PressKey(Main.UltraGrid2, Keys.Down)
+                            ViewOf(Main.UltraGrid2).CurrentCell = Nothing
+                            PressKey(Main.UltraGrid2, Keys.Up)
+                            Assert.Empty(Dialogs.Seen)
+                        End Sub))
+    End Sub
+
+    <Fact>
     Public Sub ChoosingASortInTheSortListSortsTheEffectsManagerByItsRankedColumns()
         Run(Sub()
                 Dim dir = NewFolder()
