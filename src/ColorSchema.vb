@@ -120,29 +120,29 @@ Public Class ColorSchema
     ''' by name, so the older entry wins.
     ''' </summary>
     Public Sub loadSchema(ByVal path As String)
-        Dim _file As New FileStream(path, FileMode.Open)
-        Dim binReader As New BinaryReader(_file)
-        Dim count As Int16 = binReader.ReadInt16
-        For i As Int16 = 0 To count - 1
-            Dim c As New ColorSetting
-            c.name = binReader.ReadString()
-            Dim R As Byte = binReader.ReadByte
-            Dim G As Byte = binReader.ReadByte
-            Dim B As Byte = binReader.ReadByte
-            ' FromArgb with three arguments sets alpha to 255, so a color saved as (10, 20, 30)
-            ' loads as ARGB (255, 10, 20, 30).
-            c.color = System.Drawing.Color.FromArgb(R, G, B)
-            addColor(c)
-        Next
-        count = binReader.ReadInt16
-        For i As Int16 = 0 To count - 1
-            Dim c As New StyleSetting
-            c.name = binReader.ReadString
-            c.flag = binReader.ReadInt32
-            addStyle(c)
-        Next
+        Using _file As New FileStream(path, FileMode.Open)
+            Dim binReader As New BinaryReader(_file)
+            Dim count As Int16 = binReader.ReadInt16
+            For i As Int16 = 0 To count - 1
+                Dim c As New ColorSetting
+                c.name = binReader.ReadString()
+                Dim R As Byte = binReader.ReadByte
+                Dim G As Byte = binReader.ReadByte
+                Dim B As Byte = binReader.ReadByte
+                ' FromArgb with three arguments sets alpha to 255, so a color saved as (10, 20, 30)
+                ' loads as ARGB (255, 10, 20, 30).
+                c.color = System.Drawing.Color.FromArgb(R, G, B)
+                addColor(c)
+            Next
+            count = binReader.ReadInt16
+            For i As Int16 = 0 To count - 1
+                Dim c As New StyleSetting
+                c.name = binReader.ReadString
+                c.flag = binReader.ReadInt32
+                addStyle(c)
+            Next
 
-        _file.Close()
+        End Using
     End Sub
 
 

@@ -7,7 +7,7 @@ Module EffectsManagement
     ''' beeps.
     ''' </summary>
     Public Sub OpenEffectFromLibraryMngmnt()
-        If IsNothing(frmMain.Library_tree.SelectedNode) Then
+        If IsNothing(frmMain.Library_tree.SelectedNode) OrElse IsNothing(frmMain.Library_tree.SelectedNode.Parent) Then
             Beep()
             Exit Sub
         End If
@@ -359,9 +359,9 @@ Module EffectsManagement
         cont = 1
 
         ' The counter is appended to the source name, so duplicating "Comet 2" gives "Comet 2
-        ' 1", or "Comet 2 2" if that is taken. Only shell names are checked, and the clone is
-        ' not added to the library here.
-        Do While Not IsNothing(currentLibrary.ShellLibrary.GetShell(newname & " " & cont))
+        ' 1", or "Comet 2 2" if that is taken by an effect or a pattern. The clone is not added
+        ' to the library here.
+        Do While nameExists(newname & " " & cont)
             cont = cont + 1
         Loop
 
@@ -385,12 +385,12 @@ Module EffectsManagement
         cont = 1
 
         ' The counter only moves forward: this loop skips suffixes used by shells, and the
-        ' next one carries on from there past suffixes used by patterns.
+        ' next one carries on from there past suffixes used by patterns or shells.
         Do While Not IsNothing(currentLibrary.ShellLibrary.GetShell(newname & " " & cont))
             cont = cont + 1
         Loop
 
-        Do While Not IsNothing(currentLibrary.PatternLibrary.GetPattern(newname & " " & cont))
+        Do While nameExists(newname & " " & cont)
             cont = cont + 1
         Loop
 

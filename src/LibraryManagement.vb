@@ -177,6 +177,7 @@ Module LibraryManagement
                 frmMain.Library_tree.GetNodeByKey("EFFECTS").Nodes.Add(currentLibrary.ShellLibrary.GetShell(n).Name, currentLibrary.ShellLibrary.GetShell(n).Name)
                 frmMain.Library_tree.GetNodeByKey(currentLibrary.ShellLibrary.GetShell(n).Name).Image = Icons.getBitmap("ICO_SHELL")
             Catch
+                MsgBox(currentLibrary.ShellLibrary.GetShell(n).Name & vbCr & Err.Description, MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
             End Try
         Next
 

@@ -41,21 +41,22 @@ Public Class MRU
             wr.Write(st)
         Next
         fs.Close()
+        save = True
     End Function
     Public Function load(ByVal path As String) As Boolean
         Try
-            Dim fs As System.IO.FileStream = New System.IO.FileStream(path, System.IO.FileMode.Open)
-            Dim wr As System.IO.BinaryReader = New System.IO.BinaryReader(fs)
-            Dim cnt As Short = wr.ReadInt16()
-            For Cname As Short = 0 To cnt - 1
-                Dim st As String
-                st = wr.ReadString()
-                ' Paths whose file is gone are skipped; the rest append to the current items.
-                If System.IO.File.Exists(st) Then
-                    addItem(st)
-                End If
-            Next
-            fs.Close()
+            Using fs As System.IO.FileStream = New System.IO.FileStream(path, System.IO.FileMode.Open)
+                Dim wr As System.IO.BinaryReader = New System.IO.BinaryReader(fs)
+                Dim cnt As Short = wr.ReadInt16()
+                For Cname As Short = 0 To cnt - 1
+                    Dim st As String
+                    st = wr.ReadString()
+                    ' Paths whose file is gone are skipped; the rest append to the current items.
+                    If System.IO.File.Exists(st) Then
+                        addItem(st)
+                    End If
+                Next
+            End Using
             load = True
         Catch
             load = False

@@ -50,16 +50,20 @@ Module ProducerModule
                 p.frameRate = 30
                 Return p
 
-            ' Values come from the shell stored in the library under the selected tree key. CDbl
-            ' and CInt throw if TestingCaliber or TestingDuration is empty.
+            ' Values come from the shell stored in the library under the selected tree key. An
+            ' empty value takes the preview's default, as fillTestViewerParams does.
             Case TestViewerParams.testing.EFFECTLIBRARY
                 Dim shellToTest As New VSDSupport.Shell
                 p.effectName = frmMain.Library_tree.SelectedNode.Key
                 shellToTest = currentLibrary.ShellLibrary.GetShell(p.effectName)
 
-                p.caliber = CDbl(shellToTest.GetInformationValue("TestingCaliber"))
+                Dim tmp As String = shellToTest.GetInformationValue("TestingCaliber")
+                If tmp = "" Then tmp = CStr(shellToTest.BaseCaliber)
+                p.caliber = CDbl(tmp)
+                tmp = shellToTest.GetInformationValue("TestingDuration")
+                If tmp = "" Then tmp = "3000"
                 t = New TimeOp
-                t.milliseconds = CInt(shellToTest.GetInformationValue("TestingDuration"))
+                t.milliseconds = CInt(tmp)
                 t = t.toTime(t.milliseconds)
                 p.duration.hh = t.hh
                 p.duration.mm = t.mm
@@ -75,15 +79,15 @@ Module ProducerModule
                 p.frameWidth = 256
 
                 tempIndex = 15
-                ' Same trimming as above, but on the stored strings. Only the exact text "0"
-                ' counts as an unused slot.
-                While shellToTest.GetInformationValue("Color" & CStr(tempIndex)) = "0" And tempIndex > 0
+                ' Same trimming as above, but on the stored strings. The text "0" or an empty
+                ' value counts as an unused slot.
+                While Val(shellToTest.GetInformationValue("Color" & CStr(tempIndex))) = 0 And tempIndex > 0
                     tempIndex = tempIndex - 1
                 End While
                 If tempIndex >= 0 Then
-                    colorstring = intToHex(CInt(shellToTest.GetInformationValue("Color0")))
+                    colorstring = intToHex(CInt(Val(shellToTest.GetInformationValue("Color0"))))
                     For i = 1 To tempIndex
-                        colorstring = colorstring + "-" + intToHex(CInt(shellToTest.GetInformationValue("Color" & CStr(i))))
+                        colorstring = colorstring + "-" + intToHex(CInt(Val(shellToTest.GetInformationValue("Color" & CStr(i)))))
                     Next
                 End If
                 p.colorString = colorstring
@@ -97,9 +101,14 @@ Module ProducerModule
                 p.effectName = frmMain.Library_tree.SelectedNode.Key
                 patternToTest = currentLibrary.PatternLibrary.GetPattern(p.effectName)
 
-                p.caliber = CInt(patternToTest.GetInformationValue("TestingCaliber"))
+                ' Empty values take the preview's defaults, 100 and 2000 ms.
+                Dim tmp As String = patternToTest.GetInformationValue("TestingCaliber")
+                If tmp = "" Then tmp = "100"
+                p.caliber = CDbl(tmp)
+                tmp = patternToTest.GetInformationValue("TestingDuration")
+                If tmp = "" Then tmp = "2000"
                 t = New TimeOp
-                t.milliseconds = CInt(patternToTest.GetInformationValue("TestingDuration"))
+                t.milliseconds = CInt(tmp)
                 t = t.toTime(t.milliseconds)
                 p.duration.hh = t.hh
                 p.duration.mm = t.mm

@@ -939,7 +939,7 @@ Module PropertiesInspector
                 mainItem = CategoryLayerValues.AddChildItem( _
                     XtremePropertyGrid.PropertyItemType.xtpItemTypeText, messages.getMessage("PIPresets"), s)
                 mainItem.Description = messages.getMessage("PIHPresets")
-                tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
+                tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue
                 mainItem.Tag = tag
                 mainItem.Flags = XtremePropertyGrid.PropertyItemFlags.xtpFlagHasComboButton
@@ -1135,7 +1135,7 @@ Module PropertiesInspector
                 mainItem = CategoryLayerValues.AddChildItem( _
                     XtremePropertyGrid.PropertyItemType.xtpItemTypeText, messages.getMessage("PIPresets"), s)
                 mainItem.Description = messages.getMessage("PIHPresets")
-                tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
+                tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue
                 mainItem.Tag = tag
                 mainItem.Flags = XtremePropertyGrid.PropertyItemFlags.xtpFlagHasComboButton

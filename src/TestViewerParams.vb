@@ -52,21 +52,25 @@ Module TestViewerParams
                 h = New VSDSupport.Shell
                 ptv.effectName = frmMain.Library_tree.SelectedNode.Key
                 h = currentLibrary.ShellLibrary.GetShell(ptv.effectName)
-                ' An empty TestingCaliber or TestingDuration makes the conversion throw. The
-                ' pattern case below supplies defaults instead.
-                ptv.caliber = CDbl(h.GetInformationValue("TestingCaliber"))
-                ptv.duration = CInt(h.GetInformationValue("TestingDuration"))
-                ' Only the stored text "0" counts as an unused colour slot.
+                ' Empty values take the defaults that opening the effect gives (getFromEffect):
+                ' the base caliber, 3000 ms and colour 0.
+                Dim tmp As String = h.GetInformationValue("TestingCaliber")
+                If tmp = "" Then tmp = CStr(h.BaseCaliber)
+                ptv.caliber = CDbl(tmp)
+                tmp = h.GetInformationValue("TestingDuration")
+                If tmp = "" Then tmp = "3000"
+                ptv.duration = CInt(tmp)
+                ' The stored text "0" or an empty value counts as an unused colour slot.
                 Dim tempIndex As Integer = 15
 
                 ' attach to testing the color of library
-                While h.GetInformationValue("Color" & CStr(tempIndex)) = "0" And tempIndex > 0
+                While Val(h.GetInformationValue("Color" & CStr(tempIndex))) = 0 And tempIndex > 0
                     tempIndex = tempIndex - 1
                 End While
                 If tempIndex >= 0 Then
-                    col = intToHex(CInt(h.GetInformationValue("Color0")))
+                    col = intToHex(CInt(Val(h.GetInformationValue("Color0"))))
                     For i = 1 To tempIndex
-                        col = col + "-" + intToHex(CInt(h.GetInformationValue("Color" & CStr(i))))
+                        col = col + "-" + intToHex(CInt(Val(h.GetInformationValue("Color" & CStr(i)))))
                     Next
                 End If
                 ptv.colorString = col
@@ -82,8 +86,8 @@ Module TestViewerParams
                 ptv.effectName = frmMain.Library_tree.SelectedNode.Key
                 p = currentLibrary.PatternLibrary.GetPattern(ptv.effectName)
 
-                ' The defaults of 100 and 2000 ms apply only here; TestingParameters uses 3000 ms
-                ' when it loads a pattern.
+                ' The defaults of 100 and 2000 ms apply here and in the producer; TestingParameters
+                ' uses 3000 ms when it loads a pattern.
                 tmp = p.GetInformationValue("TestingCaliber")
                 If tmp = "" Then
                     tmp = "100"

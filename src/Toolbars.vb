@@ -214,7 +214,7 @@ Module Toolbars
         CreateButtonTool(menu, "MainToolBar", "MnuFXGHelp", "MnuFXGDormeZaWebSite", messages.getMessage("MnuFXGDormeZaWebSite"), Shortcut.None, "ICO_HELP", False, True)
 
         'Menu About
-        CreateButtonTool(menu, "MainToolBar", "MnuFXGHelp", "MnuFXGAbout", messages.getMessage("MnuFXGAbout"), Shortcut.CtrlO, "NONE", False, True)
+        CreateButtonTool(menu, "MainToolBar", "MnuFXGHelp", "MnuFXGAbout", messages.getMessage("MnuFXGAbout"), Shortcut.None, "NONE", False, True)
 
         'TOOLBAR
         CreateButtonOnToolbar(menu, "MainToolBar", "MnuFXGTest", "MnuFXGTest", messages.getMessage("MnuFXGTest"), Shortcut.F8, "NONE", False, True, Color.Red)

@@ -57,16 +57,17 @@ Public Class frmExportSelection
     End Sub
 
     Private Sub UltraButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UltraButton1.Click
-        Dim fbd As New FolderBrowserDialog()
-        Dim r As DialogResult
-        fbd.ShowNewFolderButton = True
-        r = fbd.ShowDialog()
-        ' Cancelling keeps whatever folder text was already there.
-        If r = DialogResult.OK Then
-            destFolder.Text = fbd.SelectedPath
-        Else
-            Exit Sub
-        End If
+        Using fbd As New FolderBrowserDialog()
+            Dim r As DialogResult
+            fbd.ShowNewFolderButton = True
+            r = fbd.ShowDialog()
+            ' Cancelling keeps whatever folder text was already there.
+            If r = DialogResult.OK Then
+                destFolder.Text = fbd.SelectedPath
+            Else
+                Exit Sub
+            End If
+        End Using
     End Sub
 
     Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click

@@ -214,6 +214,10 @@ Public Class EffectJobTests
                 Main.Library_tree.SelectedNode = LibNode(name)
                 ClickTool("MnuCTFXGOpenEffect")
                 Assert.Equal(name, LayerNode(0).Text)
+                ' The library's own node opens nothing.
+                Click(Main.Library_tree, LibNode("ROOT"))
+                ClickTool("MnuCTFXGOpenEffect")
+                Assert.Equal(name, LayerNode(0).Text)
             End Sub)
     End Sub
 
@@ -444,6 +448,25 @@ Public Class EffectJobTests
                 Assert.Equal("Upper half sphere", Shown("Preset"))
                 Click(Main.Layers_Tree, LayerNode(0))
                 Assert.Equal({120, 2}, {CInt(Shown("Burst height")), CInt(Shown("Inner shell layer step"))})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AllLayersViewIsListedAgainWithNoLayerSelected()
+        Run(Sub()
+                NewLibrary()
+                Dim name = NewEffect()
+                Dim ids = {"Star", "Shell", "Behavior"}.Select(Function(k) AddLayer(0, k)).ToArray()
+                Click(Main.Layers_Tree, LayerNode(ids(0)))
+                Click(Main.Layers_Tree, LayerNode(0))
+                ' A new pattern empties the layer tree; the grid still lists the effect's layers,
+                ' and naming another behaviour lists them again.
+                ClickTool("MnuCTFXGNewPattern")
+                Edit("Behavior name", "Wind")
+                Assert.Equal("Wind", CType(Lib_().ShellLibrary.GetShell(name).GetLayer(ids(2)), BehaviorLayer).behaviorName)
+                Grid.Refresh()
+                Dim presets = Descendants(Grid).Where(Function(c) c.Name = "editor" AndAlso CType(c.Tag, PropertyGridItem).Caption = "Preset")
+                Assert.Equal({ids(0), ids(1)}, presets.Select(Function(c) CInt(CType(c.Tag, PropertyGridItem).Tag.LayerID)).ToArray())
             End Sub)
     End Sub
 

@@ -46,6 +46,23 @@ Public Class ViewerJobTests
                 Assert.Contains("Caliber: 200" & vbLf, shown)
                 Assert.Contains("Duration (hh:mm:ss:ff): 00:00:03:15", shown)
                 Assert.Contains("Colours: FF0000-000000-0000FF", shown)
+                ' An effect and a pattern stored without test values play and produce with the
+                ' defaults: the base caliber and 3000 ms, 100 and 2000 ms.
+                Dim bare As New VSDSupport.EffectLibrary
+                bare.ShellLibrary.AddShell(New VSDSupport.Shell With {.Name = "Bare", .BaseCaliber = 75})
+                bare.PatternLibrary.AddPattern(New VSDSupport.Pattern With {.Name = "Plain"})
+                Dim file = IO.Path.Combine(NewFolder(), "bare.lib")
+                bare.Save(file)
+                Dialogs.Press("No")
+                Dialogs.GiveFile(file)
+                ClickTool("MnuFXGOpenLibrary")
+                For Each played In {"Bare:75:3000:00:00:03:00", "Plain:100:2000:00:00:02:00"}
+                    Dim v = played.Split(":"c)
+                    ClickNode(v(0))
+                    p = ViewerParams()
+                    Assert.Equal({v(0), v(1), v(2), "000000"}, {p.effectName, CStr(p.caliber), CStr(p.duration), p.colorString})
+                    Assert.Contains("Caliber: " & v(1) & vbLf & "Duration (hh:mm:ss:ff): " & String.Join(":", v, 3, 4), Produce())
+                Next
             End Sub)
     End Sub
 
