@@ -1,6 +1,7 @@
 ' Stand-in for the Jet 4.0 engine behind System.Data.OleDb, which Mono does not implement: an
 ' OleDbCommand runs on its connection's SQLite connection, after turning the few Jet statements
-' SQLite refuses into SQLite ones. Parameters ("?") are bound by position.
+' SQLite refuses into SQLite ones and giving TEXT(n) columns Jet's size limit. Parameters ("?")
+' are bound by position.
 Imports System.Data.Common
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -104,6 +105,9 @@ Namespace Global.System.Data.OleDb
             If m.Success Then
                 ' A COUNTER key is an auto-increment key; SQLite only makes one as the table is made.
                 Dim column As String = m.Groups(2).Value & If(m.Groups(3).Success, "INTEGER PRIMARY KEY AUTOINCREMENT", "")
+                ' Jet refuses a text longer than its column's size; SQLite keeps any length.
+                Dim size As Match = Regex.Match(column, "^\s*(\[[^\]]+\])\s*TEXT\s*\((\d+)\)\s*$", RegexOptions.IgnoreCase)
+                If size.Success Then column &= " CHECK (length(" & size.Groups(1).Value & ") <= " & size.Groups(2).Value & ")"
                 Dim table As Object = Run("SELECT name FROM sqlite_master WHERE type = 'table' AND name = '" & m.Groups(1).Value &
                                           "' COLLATE NOCASE AND sql LIKE '%(" & NoColumnsYet & ")'")
                 If table Is Nothing Then

@@ -54,8 +54,18 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
+        ' As Jet's, a file that is not a database is refused as it is opened, not at its first
+        ' statement as SQLite would.
         Public Overrides Sub Open()
             Sqlite.Open()
+            Try
+                Using check As New SqliteCommand("SELECT count(*) FROM sqlite_master", Sqlite)
+                    check.ExecuteScalar()
+                End Using
+            Catch
+                Sqlite.Close()
+                Throw
+            End Try
         End Sub
 
         Public Overrides Sub Close()
