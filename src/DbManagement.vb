@@ -7,7 +7,7 @@ Imports VSDSupport
 ''' </summary>
 Module DbManagement
 
-    Sub createIdentityCommand(ByVal cmd As OleDbCommand)
+    Sub createIdentityCommand(ByRef cmd As OleDbCommand)
         cmd = New OleDbCommand
         cmd.CommandText = "SELECT @@IDENTITY"
         cmd.Connection = EffectManagerfile.connection
@@ -19,13 +19,15 @@ Module DbManagement
 
         cmd = New OleDbCommand
         ' @@IDENTITY is scoped to the connection, so it reflects only inserts made on that same
-        ' open connection.
+        ' open connection: an open one is used as it is, a closed one is opened just for this and
+        ' gives 0.
         cmd = New OleDbCommand
         cmd.CommandText = "SELECT @@IDENTITY"
         cmd.Connection = em.connection
-        cmd.Connection.Open()
+        Dim opened As Boolean = (cmd.Connection.State = ConnectionState.Closed)
+        If opened Then cmd.Connection.Open()
         Dim result As Integer = Integer.Parse(cmd.ExecuteScalar.ToString())
-        cmd.Connection.Close()
+        If opened Then cmd.Connection.Close()
         Return result
 
     End Function
@@ -111,8 +113,7 @@ Module DbManagement
         da = New OleDbDataAdapter(cmd)
         cb = New OleDbCommandBuilder(da)
         Try
-            ' Failure to build the commands is ignored here, and the later Update then fails
-            ' silently.
+            ' Failure to build the commands is ignored here, and the later Update then fails.
             da.InsertCommand = cb.GetInsertCommand()
             da.UpdateCommand = cb.GetUpdateCommand()
         Catch
@@ -124,6 +125,9 @@ Module DbManagement
 
         Catch
             MsgBox("PASSO 2:" & Err.Description)
+            conacc.Close()
+            conacc2.Close()
+            Return False
         End Try
 
         cnt = 0
@@ -182,17 +186,20 @@ Module DbManagement
             ds2.Tables(0).Rows.Add(dr)
 
         Next
+        Dim exported As Boolean = True
         Try
-            ' All converted rows are written here in one call. Errors are swallowed and True is
+            ' All converted rows are written here in one call. An error is shown and False is
             ' returned.
             da.Update(ds2.Tables(0))
         Catch
+            MsgBox("PASSO 3:" & Err.Description)
+            exported = False
         End Try
 
         conacc.Close()
         conacc2.Close()
 
-        Return True
+        Return exported
 
     End Function
 
@@ -218,6 +225,8 @@ Module DbManagement
         Dim conacc2 As OleDbConnection = New OleDbConnection(strConn2)
         conacc2.Open()
         Dim cmd As OleDbCommand
+        ' The last error met while rows are built or written; it is shown once at the end.
+        Dim fillError As String = ""
 
 
 
@@ -307,8 +316,8 @@ Module DbManagement
 
                                     Else
                                         ' Outside mode "510", an empty duration makes CInt throw.
-                                        ' For a shell, the Try around it then drops that shell's
-                                        ' remaining rows.
+                                        ' The Try around it then drops that shell's remaining
+                                        ' rows, and the fill reports it at the end.
                                         durstring = cc2(idx)
                                     End If
                                     dr(cur.ColumnName.ToString) = CInt(durstring)
@@ -344,6 +353,7 @@ Module DbManagement
 
                 Next
             Catch
+                fillError = Err.Description
             End Try
             count += 1
             Try
@@ -365,72 +375,76 @@ Module DbManagement
             cc1 = pcal
             cc2 = pdur
 
-            ' The pattern loop has no Try. An empty duration outside mode "510" makes CInt throw
-            ' out of the function.
-            For idx = 0 To UBound(cc1)
-                dr = ds2.Tables(0).NewRow
-                If (mode = "510") Then
-                    dr("EffectId") = cc
-                End If
-
-                cc = cc + 1
-                Dim cur As DataColumn
-                Dim durstring As String
-                For Each cur In ds2.Tables(0).Columns
-                    If cur.ColumnName.ToString <> "ID" Then
-                        Select Case UCase(cur.ColumnName.ToString)
-                            Case "PFT"
-                                dr(cur.ColumnName.ToString) = 0
-                            Case "DUR"
-                                If mode = "510" Then
-                                    Dim d2, d1 As Integer
-                                    If cc2(idx) = "" Then
-
-                                        d1 = 0
-                                    Else
-                                        d1 = CInt(cc2(idx))
-                                    End If
-                                    d2 = 33
-                                    Dim vc1, vc2 As Byte
-                                    Dim res As Integer
-                                    res = d1
-                                    vc1 = res \ 1000
-                                    vc2 = ((res Mod 1000) * 30) \ 1000
-                                    If (vc2 < 10) Then
-                                        durstring = (vc1 & "0" & vc2)
-                                    Else
-                                        durstring = (vc1 & vc2)
-                                    End If
-
-                                Else
-                                    durstring = cc2(idx)
-                                End If
-                                dr(cur.ColumnName.ToString) = CInt(durstring)
-                            Case "TYPE", "EFFECTTYPE"
-                                dr(cur.ColumnName.ToString) = "PATTERN"
-                            Case "CAL"
-                                If cc1(idx) = "" Then
-
-                                    dr(cur.ColumnName.ToString) = 0
-                                Else
-                                    dr(cur.ColumnName.ToString) = cc1(idx)
-                                End If
-                            Case "EFFECTDESCRIPTION"
-                                dr(cur.ColumnName.ToString) = p.Name
-                            Case "VISUALREFERENCE"
-
-                                ' Same shoot(...) layout as for shells, but with a fixed colour
-                                ' field instead of one built from the pattern.
-                                dr(cur.ColumnName.ToString) = "shoot(" + p.Name + "*" + "000000" + "*0*0)"
-                        End Select
+            ' As for shells, an error drops the pattern's remaining rows, and the fill reports it at
+            ' the end.
+            Try
+                For idx = 0 To UBound(cc1)
+                    dr = ds2.Tables(0).NewRow
+                    If (mode = "510") Then
+                        dr("EffectId") = cc
                     End If
 
+                    cc = cc + 1
+                    Dim cur As DataColumn
+                    Dim durstring As String
+                    For Each cur In ds2.Tables(0).Columns
+                        If cur.ColumnName.ToString <> "ID" Then
+                            Select Case UCase(cur.ColumnName.ToString)
+                                Case "PFT"
+                                    dr(cur.ColumnName.ToString) = 0
+                                Case "DUR"
+                                    If mode = "510" Then
+                                        Dim d2, d1 As Integer
+                                        If cc2(idx) = "" Then
+
+                                            d1 = 0
+                                        Else
+                                            d1 = CInt(cc2(idx))
+                                        End If
+                                        d2 = 33
+                                        Dim vc1, vc2 As Byte
+                                        Dim res As Integer
+                                        res = d1
+                                        vc1 = res \ 1000
+                                        vc2 = ((res Mod 1000) * 30) \ 1000
+                                        If (vc2 < 10) Then
+                                            durstring = (vc1 & "0" & vc2)
+                                        Else
+                                            durstring = (vc1 & vc2)
+                                        End If
+
+                                    Else
+                                        durstring = cc2(idx)
+                                    End If
+                                    dr(cur.ColumnName.ToString) = CInt(durstring)
+                                Case "TYPE", "EFFECTTYPE"
+                                    dr(cur.ColumnName.ToString) = "PATTERN"
+                                Case "CAL"
+                                    If cc1(idx) = "" Then
+
+                                        dr(cur.ColumnName.ToString) = 0
+                                    Else
+                                        dr(cur.ColumnName.ToString) = cc1(idx)
+                                    End If
+                                Case "EFFECTDESCRIPTION"
+                                    dr(cur.ColumnName.ToString) = p.Name
+                                Case "VISUALREFERENCE"
+
+                                    ' Same shoot(...) layout as for shells, but with a fixed colour
+                                    ' field instead of one built from the pattern.
+                                    dr(cur.ColumnName.ToString) = "shoot(" + p.Name + "*" + "000000" + "*0*0)"
+                            End Select
+                        End If
+
+                    Next
+
+                    ds2.Tables(0).Rows.Add(dr)
+
+
                 Next
-
-                ds2.Tables(0).Rows.Add(dr)
-
-
-            Next
+            Catch
+                fillError = Err.Description
+            End Try
             count = count + 1
             Try
 
@@ -440,17 +454,21 @@ Module DbManagement
             End Try
         Next
         Try
-            ' All accumulated rows are sent in one call. An error here is swallowed and True is
-            ' still returned.
+            ' All accumulated rows are sent in one call. An error here is reported below with
+            ' the others.
             da.Update(ds2.Tables(0))
         Catch
-
+            fillError = Err.Description
         End Try
         da.Dispose()
         ds2.Dispose()
         conacc2.Close()
         conacc2.Dispose()
         Beep()
+        If fillError <> "" Then
+            MsgBox("step 3:" & fillError)
+            Return False
+        End If
         Return True
 
     End Function
@@ -543,7 +561,6 @@ Module DbManagement
             Return False
         End Try
 
-        conacc.Open()
         Dim da, da2 As OleDbDataAdapter
         Dim cb As OleDbCommandBuilder
         Dim ds1 As DataSet = New DataSet
@@ -566,10 +583,14 @@ Module DbManagement
             MsgBox("Error in creating the command:" & Err.Description)
         End Try
         Try
+            conacc.Open()
             da2.Fill(ds1)
             da.Fill(ds2)
         Catch
             MsgBox("PASSO 2:" & Err.Description)
+            conacc.Close()
+            conacc2.Close()
+            Return False
         End Try
         Dim x As Integer
         Dim dr As DataRow
@@ -617,14 +638,17 @@ Module DbManagement
             Next
             ds2.Tables(0).Rows.Add(dr)
         Next
+        Dim imported As Boolean = True
         Try
-            ' The whole import is sent in one Update. Errors are swallowed and True is returned.
+            ' The whole import is sent in one Update. An error is shown and False is returned.
             da.Update(ds2.Tables(0))
         Catch
+            MsgBox("PASSO 3:" & Err.Description)
+            imported = False
         End Try
         conacc.Close()
         conacc2.Close()
-        Return True
+        Return imported
 
     End Function
 

@@ -33,6 +33,7 @@ Public Class MDBDatabase
             ' v_path changes only after a successful create; on failure it keeps its previous
             ' value.
             cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + path + ";" + ";Jet OLEDB:Engine Type=4")
+            cat.ActiveConnection.Close()
             v_path = path
         Catch ex As Exception
             Return False
@@ -56,6 +57,7 @@ Public Class MDBDatabase
 
         Try
             cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + v_path + ";" + ";Jet OLEDB:Engine Type=4")
+            cat.ActiveConnection.Close()
         Catch ex As Exception
             Return False
         End Try
@@ -163,16 +165,17 @@ Public Class MDBDatabase
 
         conn = New OleDbConnection(strConn)
         cmd = New OleDbCommand(str, conn)
-        conn.Open()
 
         Try
+            conn.Open()
             dtr = cmd.ExecuteReader(CommandBehavior.SingleRow)
             ' On an empty FILEINFO table, Read returns False and reading VERSION throws, so this
             ' lands in the error branch and returns False.
             dtr.Read()
             ' Only the first FILEINFO row is compared, as a string, against the expected version.
             If dtr.Item("VERSION") <> version Then
-
+                dtr.Close()
+                conn.Close()
                 Return False
 
             End If
@@ -198,9 +201,9 @@ Public Class MDBDatabase
         Dim dtr As OleDbDataReader
         Dim str As String = ""
         Dim strFileInfo As String = ""
-        ' For "SCX" no statements are built, so both commands stay empty.
+        ' For "SCX" there are no statements to run, so nothing is written.
         If fileType = "SCX" Then
-
+            Return True
         Else
             ' One placeholder row, with 0 in number columns and a single space in text columns.
             str = "INSERT INTO EFFECTS (CAL, DUR, PFT, EFFECTDESCRIPTION, EFFECTTYPE, REF, MFG, MAGAZINE, PRICE1, PRICE2," + _

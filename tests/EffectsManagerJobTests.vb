@@ -78,6 +78,7 @@ Public Class EffectsManagerJobTests
                 Assert.True(band.Columns("CAMERA").Hidden)
                 Assert.Equal(0, band.Columns("CAL").DefaultCellValue)
                 Assert.False(Main.UltraDockManager1.ControlPanes("EffectsManager").Closed)
+                Assert.Same(globals.EffectManagerfile.connection, globals.cmdGetIdentity.Connection)
             End Sub)
     End Sub
 
@@ -160,6 +161,42 @@ Public Class EffectsManagerJobTests
                 Assert.Contains("FXGEN: Impossible to convert a file on itlself. please Select a different filename", Dialogs.Seen)
                 Assert.Equal(converted, Main.UltraGrid1.Text)
                 Assert.Equal("Peony|100|500|2500|Red peony", Cells(Rows(0), "EFFECTTYPE", "CAL", "PFT", "DUR", "EFFECTDESCRIPTION"))
+            End Sub)
+    End Sub
+
+    ' Another program writing to a file: it waits a second at most for the locks held on it.
+    Private Shared Sub WriteFromOutside(file As String)
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & file)
+            conn.Open()
+            Dim cmd = conn.CreateCommand()
+            cmd.CommandTimeout = 1
+            cmd.CommandText = "UPDATE FILEINFO SET VERSION = '1.3'"
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAFileOfAnotherVersionOrNoDatabaseLeavesItUnlockedAndTheShownFileInPlace()
+        Run(Sub()
+                Dim other = NewEM()
+                WriteFromOutside(other)
+                NewEM()
+                Dim shown = globals.gridDataTable
+                Dim text = IO.Path.Combine(NewFolder(), "text.efx")
+                IO.File.WriteAllText(text, "Peony, Willow")
+                Dialogs.Reset()
+                ' Not converted: the file is left free for others.
+                Dialogs.GiveFile(other) : Dialogs.Press("No")
+                ClickTool("MnuFXGEMOpen")
+                WriteFromOutside(other)
+                ' No database: said so, and a conversion fails with its message.
+                Dialogs.GiveFile(text) : Dialogs.Press("OK") : Dialogs.Press("No")
+                ClickTool("MnuFXGEMOpen")
+                Dialogs.GiveFile(text) : Dialogs.Press("OK") : Dialogs.Press("Yes") : Dialogs.GiveFile(IO.Path.Combine(NewFolder(), "new.efx")) : Dialogs.Press("OK")
+                ClickTool("MnuFXGEMOpen")
+                Assert.Same(shown, globals.gridDataTable)
+                Assert.Equal(2, Dialogs.Seen.Where(Function(m) m = "ERROR: infalid file format").Count())
+                Assert.StartsWith("FXGEN: PASSO 2:", Dialogs.Seen.Last())
             End Sub)
     End Sub
 
@@ -290,6 +327,21 @@ Public Class EffectsManagerJobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ExportFor510SaysSoWhenAnEffectDoesNotFitItsLayout()
+        Run(Sub()
+                NewEM()
+                ' TYPE holds 36 characters in the Show Director layout.
+                AddRow("EFFECTTYPE", "Red peony with a crackling gold willow tail")
+                View.CurrentCell = View.Rows(1).Cells(1)
+                Dialogs.Reset()
+                Dialogs.GiveFile(IO.Path.Combine(NewFolder(), "sd5.efx"))
+                ClickTool("MnuFXGEMExport505")
+                Assert.Equal(2, Dialogs.Seen.Count)
+                Assert.StartsWith("FXGEN: PASSO 3:", Dialogs.Seen(0))
+            End Sub)
+    End Sub
+
     ' Sets the dialog's fields, then clicks Create once the answer is done, so its messages are
     ' answered in turn.
     Private Shared Sub CreateFromLibrary(fill As Action(Of frm_EmFromLibrary))
@@ -377,6 +429,49 @@ Public Class EffectsManagerJobTests
                 ClickTool("MnuFXGEMNewFromLibrary")
                 Assert.Equal({"200", "215", "300", "300", "307", "315", "400", "500", "700", "215", "215", "300", "307", "315", "400"},
                              Effects510(sd).Rows.Cast(Of DataRow)().Select(Function(r) Convert.ToString(r("DUR"))))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewFromLibrarySaysWhatItCouldNotWriteAndWritesTheRest()
+        Run(Sub()
+                NewLibraryWithEffect()
+                ClickTool("MnuCTFXGNewPattern")
+                Dim create = Sub(fill As Action(Of frm_EmFromLibrary))
+                                 Dim failure As Exception = Nothing
+                                 Dialogs.Reset()
+                                 Dialogs.Handle(Function(f)
+                                                    Dim d = DirectCast(f, frm_EmFromLibrary)
+                                                    fill(d)
+                                                    Try
+                                                        d.btn_create.PerformClick()
+                                                    Catch ex As Exception
+                                                        failure = ex
+                                                    End Try
+                                                    d.Close()
+                                                    Return True
+                                                End Function)
+                                 ClickTool("MnuFXGEMNewFromLibrary")
+                                 If failure IsNot Nothing Then Throw failure
+                             End Sub
+                ' A pattern duration left out: the other rows are written.
+                Dim file = IO.Path.Combine(NewFolder(), "lib.efx")
+                create(Sub(d)
+                           d.txt_Pcal.Text = "100,125" : d.txt_Pdur.Text = "2500,"
+                           d.txt_filename.Text = file
+                           d.RadioButton2.Checked = True
+                       End Sub)
+                Assert.Single(Dialogs.Seen, Function(m) m.StartsWith("FXGEN: step 3:"))
+                OpenEM(file)
+                Dim written = Rows.Cast(Of DataRow)().Select(Function(r) Cells(r, "EFFECTTYPE", "CAL", "DUR"))
+                Assert.Equal({globals.currentEffect.Name & "|50|2000", "PATTERN|100|2500"}, {written.First(), written.Last()})
+                ' A description longer than the 128 characters of the Show Director layout.
+                globals.currentEffect.Description = New String("d"c, 129)
+                create(Sub(d)
+                           d.txt_filename.Text = IO.Path.Combine(NewFolder(), "sd.efx")
+                           d.RadioButton1.Checked = True
+                       End Sub)
+                Assert.Single(Dialogs.Seen, Function(m) m.StartsWith("FXGEN: step 3:"))
             End Sub)
     End Sub
 
