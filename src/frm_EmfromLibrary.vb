@@ -103,12 +103,18 @@ Public Class frm_EmFromLibrary
         isValid = checkfields()
         If isValid = "none" Then
             ' Disabled while writing to block a second click. Every path below re-enables it,
-            ' including the failed template copy.
+            ' including a file that can't be made in either format.
             btn_create.Enabled = False
 
 
             If Me.RadioButton1.Checked Then
-                createEffectsDatabase510(txt_filename.Text)
+                Try
+                    createEffectsDatabase510(txt_filename.Text)
+                Catch
+                    MsgBox(Err.Description, MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
+                    btn_create.Enabled = True
+                    Exit Sub
+                End Try
                 fillEffectsDatabase("510", txt_filename.Text, a_cals, a_durs, g_cals, g_durs, p_cals, p_durs, ProgressBar1)
                 Dim objProc As System.Diagnostics.Process
                 objProc = New System.Diagnostics.Process

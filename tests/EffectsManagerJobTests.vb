@@ -403,20 +403,22 @@ Public Class EffectsManagerJobTests
                 OpenEM(file)
                 Assert.Equal({shell & "|50|2000", shell & "|75|3000", "PATTERN|100|2500"},
                              Rows.Cast(Of DataRow)().Select(Function(r) Cells(r, "EFFECTTYPE", "CAL", "DUR")))
-                ' Create in the second format with no file chosen: the retry message, and the
-                ' button can be pressed again.
-                Dim enabled = False
-                Dialogs.Reset()
-                CreateFromLibrary(Sub(d) d.RadioButton2.Checked = True)
-                Dialogs.Press("OK")
-                Dialogs.Handle(Function(f)
-                                   enabled = DirectCast(f, frm_EmFromLibrary).btn_create.Enabled
-                                   f.Close()
-                                   Return True
-                               End Function)
-                ClickTool("MnuFXGEMNewFromLibrary")
-                Assert.Single(Dialogs.Seen.Where(Function(m) m.StartsWith("FXGEN: The file is currently in use")))
-                Assert.True(enabled)
+                ' Create in either format with no file chosen: a message (in the second format,
+                ' the retry message), and the button can be pressed again.
+                For Each secondFormat In {True, False}
+                    Dim enabled = False
+                    Dialogs.Reset()
+                    CreateFromLibrary(Sub(d) d.RadioButton2.Checked = secondFormat)
+                    Dialogs.Press("OK")
+                    Dialogs.Handle(Function(f)
+                                       enabled = DirectCast(f, frm_EmFromLibrary).btn_create.Enabled
+                                       f.Close()
+                                       Return True
+                                   End Function)
+                    ClickTool("MnuFXGEMNewFromLibrary")
+                    Assert.Single(Dialogs.Seen.Where(Function(m) m.StartsWith(If(secondFormat, "FXGEN: The file is currently in use", "Error: "))))
+                    Assert.True(enabled)
+                Next
                 ' The dialog's own lists in the Show Director format: every pair, each duration
                 ' as seconds then frames.
                 Dim sd = IO.Path.Combine(NewFolder(), "sd.efx")
