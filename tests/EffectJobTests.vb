@@ -136,7 +136,7 @@ Public Class EffectJobTests
         Return Lib_().ShellLibrary.GetShell(effect)
     End Function
 
-    ' ---- jobs ----
+    ' ---- tests ----
 
     <Fact>
     Public Sub NewEffectAndNewPatternAreUniquelyNamedAndOpen()

@@ -5,7 +5,7 @@ Imports VSDSupport
 Imports XtremePropertyGrid
 
 ''' <summary>Effect library jobs: new, open, recent files, save, save as, import, refresh,
-''' library properties and exit (issue 17).</summary>
+''' library properties and exit.</summary>
 Public Class LibraryJobTests
     Implements IDisposable
 

@@ -5,7 +5,7 @@ Imports Infragistics.Win.UltraWinStatusBar
 Imports G = FXGEN.globals
 
 ''' <summary>
-''' Jobs of issue 19: test viewer, its controls, producer, layouts, pane captions, about, web sites
+''' Test viewer, its controls, producer, layouts, pane captions, about, web sites
 ''' and user guide.
 ''' </summary>
 Public Class ViewerJobTests
