@@ -8,7 +8,7 @@ Module Conversion
         r = (i \ 65536) Mod 256
         g = (i \ 256) Mod 256
         b = (i) Mod 256
-        Dim rs, gs, bs, ret As String
+        Dim rs, gs, bs As String
         rs = UCase(Hex(b))
         If rs.Length < 2 Then rs = "0" & rs
         gs = UCase(Hex(g))
@@ -16,20 +16,18 @@ Module Conversion
         bs = UCase(Hex(r))
         If bs.Length < 2 Then bs = "0" & bs
 
-        ret = rs & gs & bs
-        Return ret
+        Return rs & gs & bs
     End Function
     ''' <summary>
     ''' Swaps the low and high bytes: &amp;H123456 gives &amp;H563412. Applying it twice returns the
     ''' original 24-bit value.
     ''' </summary>
     Public Function reverseColor(ByVal i As Integer)
-        Dim r, g, b, res As Integer
+        Dim r, g, b As Integer
         r = (i \ 65536) Mod 256
         g = (i \ 256) Mod 256
         b = (i) Mod 256
-        res = r + g * 256 + b * 65536
-        reverseColor = res
+        reverseColor = r + g * 256 + b * 65536
     End Function
 
 End Module

@@ -13,11 +13,8 @@ Module DbManagement
         cmd.Connection = EffectManagerfile.connection
     End Sub
 
-    Function getMaxID(ByVal em As DataBasesManagement) As Integer
+    Function getLastIdentity(ByVal em As DataBasesManagement) As Integer
         Dim cmd As OleDbCommand
-        Dim con As OleDbConnection = em.connection
-
-        cmd = New OleDbCommand
         ' @@IDENTITY is scoped to the connection, so it reflects only inserts made on that same
         ' open connection: an open one is used as it is, a closed one is opened just for this and
         ' gives 0.
@@ -148,18 +145,17 @@ Module DbManagement
 
                     ' The new format's ID is an autonumber with no old-format counterpart.
                     ' EffectId is numbered separately from 0.
-                    If dc.ColumnName.ToString <> "ID" Then
-                        Select Case dc.ColumnName.ToString
+                    If dc.ColumnName <> "ID" Then
+                        Select Case dc.ColumnName
                             Case "PFT"
-                                dr(dc.ColumnName.ToString) = CInt(ds1.Tables(0).Rows(x)(dc.ColumnName.ToString)) \ 100
+                                dr(dc.ColumnName) = CInt(ds1.Tables(0).Rows(x)(dc.ColumnName)) \ 100
                             Case "DUR"
                                 ' Milliseconds become seconds followed by two digits of frames at
                                 ' 30 per second. For example, 2500 gives 2 s and (500*30)\1000 =
                                 ' 15 frames, so 215; 1100 gives 2-digit padding "103". s1 is a
                                 ' Byte, so 256 s or more throws and the Catch below leaves DUR
                                 ' unset for that row.
-                                Dim s As Integer = ds1.Tables(0).Rows(x)(dc.ColumnName.ToString)
-                                Dim d2 As Integer = 33
+                                Dim s As Integer = ds1.Tables(0).Rows(x)(dc.ColumnName)
                                 Dim s1 As Byte = s \ 1000
                                 Dim s2 As Byte = ((s Mod 1000) * 30) \ 1000
                                 Dim cad As String
@@ -168,9 +164,9 @@ Module DbManagement
                                 Else
                                     cad = s1 & s2
                                 End If
-                                dr(dc.ColumnName.ToString) = CInt(cad)
+                                dr(dc.ColumnName) = CInt(cad)
                             Case Else
-                                dr(dc.ColumnName.ToString) = ds1.Tables(0).Rows(x)(dc.ColumnName.ToString)
+                                dr(dc.ColumnName) = ds1.Tables(0).Rows(x)(dc.ColumnName)
                         End Select
                     End If
                 Catch
@@ -211,16 +207,16 @@ Module DbManagement
     ''' </summary>
     Function fillEffectsDatabase(ByVal mode As String, ByVal filename As String, ByVal acal() As String, ByVal adur() As String, ByVal gcal() As String, ByVal gdur() As String, ByVal pcal() As String, ByVal pdur() As String, ByVal pb As Infragistics.Win.UltraWinProgressBar.UltraProgressBar) As Boolean
         Dim count As Integer
-        Dim projectindex As Integer = 0
+        Dim patternIndex As Integer = 0
         ' The progress bar advances once per shell and once per pattern, so it reaches 100 after
         ' the last pattern.
         Dim maxcount As Integer = currentLibrary.ShellLibrary.GetShellCount + currentLibrary.PatternLibrary.GetPatternCount
-        Dim ccc As Integer
+        Dim shellIndex As Integer
         count = 0
 
 
         Dim strConn2 As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + filename
-        Dim cc As Integer
+        Dim nextEffectId As Integer
         Dim idx As Integer
         Dim conacc2 As OleDbConnection = New OleDbConnection(strConn2)
         conacc2.Open()
@@ -256,94 +252,91 @@ Module DbManagement
             MsgBox("step 2:" & Err.Description)
         End Try
 
-        cc = 0
+        nextEffectId = 0
 
         Dim s As Shell = New Shell
-        For ccc = 0 To currentLibrary.ShellLibrary.GetShellCount() - 1
+        For shellIndex = 0 To currentLibrary.ShellLibrary.GetShellCount() - 1
             Try
 
-                s = currentLibrary.ShellLibrary.GetShell(ccc)
-                Dim cc1() As String
-                Dim cc2() As String
+                s = currentLibrary.ShellLibrary.GetShell(shellIndex)
+                Dim calibers() As String
+                Dim durations() As String
                 ' ShellType 0 takes the a-arrays; every other type takes the g-arrays.
                 If (s.ShellType = 0) Then
-                    cc1 = acal
-                    cc2 = adur
+                    calibers = acal
+                    durations = adur
                 Else
-                    cc1 = gcal
-                    cc2 = gdur
+                    calibers = gcal
+                    durations = gdur
                 End If
 
-                For idx = 0 To UBound(cc1)
+                For idx = 0 To UBound(calibers)
 
                     dr = ds2.Tables(0).NewRow
-                    ' cc keeps counting across shells and patterns, so EffectIds stay distinct
+                    ' nextEffectId keeps counting across shells and patterns, so EffectIds stay distinct
                     ' over the whole fill. In other modes EffectId is left unset.
                     If (mode = "510") Then
-                        dr("EffectId") = cc
+                        dr("EffectId") = nextEffectId
                     End If
 
-                    cc = cc + 1
+                    nextEffectId = nextEffectId + 1
                     Dim cur As DataColumn
                     Dim durstring As String
                     For Each cur In ds2.Tables(0).Columns
-                        If cur.ColumnName.ToString <> "ID" Then
-                            Select Case UCase(cur.ColumnName.ToString)
+                        If cur.ColumnName <> "ID" Then
+                            Select Case UCase(cur.ColumnName)
                                 Case "PFT"
-                                    dr(cur.ColumnName.ToString) = 0
+                                    dr(cur.ColumnName) = 0
                                 Case "DUR"
                                     If mode = "510" Then
-                                        Dim d2, d1 As Integer
-                                        If cc2(idx) = "" Then
+                                        Dim d1 As Integer
+                                        If durations(idx) = "" Then
 
                                             d1 = 0
                                         Else
-                                            d1 = CInt(cc2(idx))
+                                            d1 = CInt(durations(idx))
                                         End If
-                                        d2 = 33
-                                        Dim vc1, vc2 As Byte
-                                        Dim res As Integer
-                                        res = d1
+                                        Dim seconds, frames As Byte
                                         ' Same seconds-and-frames packing as the export, e.g. 1100
-                                        ' ms gives "103". vc1 is a Byte, so 256 s or more throws.
-                                        vc1 = res \ 1000
-                                        vc2 = ((res Mod 1000) * 30) \ 1000
-                                        If (vc2 < 10) Then
-                                            durstring = (vc1 & "0" & vc2)
+                                        ' ms gives "103". seconds is a Byte, so 256 s or more throws.
+                                        seconds = d1 \ 1000
+                                        frames = ((d1 Mod 1000) * 30) \ 1000
+                                        If (frames < 10) Then
+                                            durstring = (seconds & "0" & frames)
                                         Else
-                                            durstring = (vc1 & vc2)
+                                            durstring = (seconds & frames)
                                         End If
 
                                     Else
                                         ' Outside mode "510", an empty duration makes CInt throw.
                                         ' The Try around it then drops that shell's remaining
                                         ' rows, and the fill reports it at the end.
-                                        durstring = cc2(idx)
+                                        durstring = durations(idx)
                                     End If
-                                    dr(cur.ColumnName.ToString) = CInt(durstring)
+                                    dr(cur.ColumnName) = CInt(durstring)
                                 Case "TYPE"
                                     ' The old-format TYPE column is TEXT(36), so names are cut to
                                     ' 35 characters.
                                     If s.Name.Length > 35 Then
-                                        dr(cur.ColumnName.ToString) = s.Name.Substring(0, 35)
+                                        dr(cur.ColumnName) = s.Name.Substring(0, 35)
                                     Else
-                                        dr(cur.ColumnName.ToString) = s.Name
+                                        dr(cur.ColumnName) = s.Name
                                     End If
                                 Case "EFFECTTYPE"
-                                    dr(cur.ColumnName.ToString) = s.Name
+                                    dr(cur.ColumnName) = s.Name
                                 Case "CAL"
-                                    If cc1(idx) = "" Then
+                                    If calibers(idx) = "" Then
 
-                                        dr(cur.ColumnName.ToString) = 0
+                                        dr(cur.ColumnName) = 0
                                     Else
-                                        dr(cur.ColumnName.ToString) = cc1(idx)
+                                        dr(cur.ColumnName) = calibers(idx)
                                     End If
                                 Case "EFFECTDESCRIPTION"
-                                    dr(cur.ColumnName.ToString) = s.Description
+                                    dr(cur.ColumnName) = s.Description
                                 Case "VISUALREFERENCE"
                                     ' The shell's name and colour string are packed into a
                                     ' shoot(...) reference. Its fields are separated by "*".
-                                    dr(cur.ColumnName.ToString) = "shoot(" + s.Name + "*" + CheckControls.reBuildColorString(s) + "*0*0)"
+                                    dr(cur.ColumnName) = "shoot(" + s.Name + "*" + CheckControls.reBuildColorString(s) + "*0*0)"
 
                             End Select
                         End If
@@ -367,72 +360,69 @@ Module DbManagement
 
         Next
         Dim p As Pattern = New Pattern
-        For projectindex = 0 To currentLibrary.PatternLibrary.GetPatternCount() - 1
+        For patternIndex = 0 To currentLibrary.PatternLibrary.GetPatternCount() - 1
 
-            p = currentLibrary.PatternLibrary.GetPattern(projectindex)
-            Dim cc1() As String
-            Dim cc2() As String
-            cc1 = pcal
-            cc2 = pdur
+            p = currentLibrary.PatternLibrary.GetPattern(patternIndex)
+            Dim calibers() As String
+            Dim durations() As String
+            calibers = pcal
+            durations = pdur
 
             ' As for shells, an error drops the pattern's remaining rows, and the fill reports it at
             ' the end.
             Try
-                For idx = 0 To UBound(cc1)
+                For idx = 0 To UBound(calibers)
                     dr = ds2.Tables(0).NewRow
                     If (mode = "510") Then
-                        dr("EffectId") = cc
+                        dr("EffectId") = nextEffectId
                     End If
 
-                    cc = cc + 1
+                    nextEffectId = nextEffectId + 1
                     Dim cur As DataColumn
                     Dim durstring As String
                     For Each cur In ds2.Tables(0).Columns
-                        If cur.ColumnName.ToString <> "ID" Then
-                            Select Case UCase(cur.ColumnName.ToString)
+                        If cur.ColumnName <> "ID" Then
+                            Select Case UCase(cur.ColumnName)
                                 Case "PFT"
-                                    dr(cur.ColumnName.ToString) = 0
+                                    dr(cur.ColumnName) = 0
                                 Case "DUR"
                                     If mode = "510" Then
-                                        Dim d2, d1 As Integer
-                                        If cc2(idx) = "" Then
+                                        Dim d1 As Integer
+                                        If durations(idx) = "" Then
 
                                             d1 = 0
                                         Else
-                                            d1 = CInt(cc2(idx))
+                                            d1 = CInt(durations(idx))
                                         End If
-                                        d2 = 33
-                                        Dim vc1, vc2 As Byte
-                                        Dim res As Integer
-                                        res = d1
-                                        vc1 = res \ 1000
-                                        vc2 = ((res Mod 1000) * 30) \ 1000
-                                        If (vc2 < 10) Then
-                                            durstring = (vc1 & "0" & vc2)
+                                        Dim seconds, frames As Byte
+                                        seconds = d1 \ 1000
+                                        frames = ((d1 Mod 1000) * 30) \ 1000
+                                        If (frames < 10) Then
+                                            durstring = (seconds & "0" & frames)
                                         Else
-                                            durstring = (vc1 & vc2)
+                                            durstring = (seconds & frames)
                                         End If
 
                                     Else
-                                        durstring = cc2(idx)
+                                        durstring = durations(idx)
                                     End If
-                                    dr(cur.ColumnName.ToString) = CInt(durstring)
+                                    dr(cur.ColumnName) = CInt(durstring)
                                 Case "TYPE", "EFFECTTYPE"
-                                    dr(cur.ColumnName.ToString) = "PATTERN"
+                                    dr(cur.ColumnName) = "PATTERN"
                                 Case "CAL"
-                                    If cc1(idx) = "" Then
+                                    If calibers(idx) = "" Then
 
-                                        dr(cur.ColumnName.ToString) = 0
+                                        dr(cur.ColumnName) = 0
                                     Else
-                                        dr(cur.ColumnName.ToString) = cc1(idx)
+                                        dr(cur.ColumnName) = calibers(idx)
                                     End If
                                 Case "EFFECTDESCRIPTION"
-                                    dr(cur.ColumnName.ToString) = p.Name
+                                    dr(cur.ColumnName) = p.Name
                                 Case "VISUALREFERENCE"
 
                                     ' Same shoot(...) layout as for shells, but with a fixed colour
                                     ' field instead of one built from the pattern.
-                                    dr(cur.ColumnName.ToString) = "shoot(" + p.Name + "*" + "000000" + "*0*0)"
+                                    dr(cur.ColumnName) = "shoot(" + p.Name + "*" + "000000" + "*0*0)"
                             End Select
                         End If
 
@@ -552,7 +542,7 @@ Module DbManagement
         ' The version row is written before the source is opened. If it fails, the function
         ' returns False with nothing copied.
         Dim cmd As OleDbCommand = New OleDbCommand("INSERT INTO FILEINFO (VERSION) VALUES (?)", conacc2)
-        cmd.Parameters.AddWithValue("@VERSION", CStr(currentEMFileVersion & ""))
+        cmd.Parameters.AddWithValue("@VERSION", currentEMFileVersion & "")
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
@@ -607,23 +597,22 @@ Module DbManagement
                     ' or "PFT" is copied without conversion.
                     Select Case dc.ColumnName
                         Case "DUR"
-                            Dim s As Integer = ds1.Tables(0).Rows(x)(dc.ColumnName.ToString)
-                            Dim res1, res2, res As Integer
+                            Dim s As Integer = ds1.Tables(0).Rows(x)(dc.ColumnName)
+                            Dim res1, res2 As Integer
                             ' This is the reverse of the export conversion. The last two digits
                             ' are frames at 30 per second, about 33.33 ms each. For example, 215
                             ' gives 2*1000 + Round(15*33.33) = 2500, so a whole number of frames
                             ' survives the round trip.
                             res1 = s \ 100
                             res2 = s Mod 100
-                            res = CInt(res1 * 1000 + Math.Round(res2 * 33.333333333333336))
-                            dr(dc.ColumnName.ToString) = res
+                            dr(dc.ColumnName) = CInt(res1 * 1000 + Math.Round(res2 * 33.333333333333336))
                         Case "PFT"
                             ' Old PFT values are scaled up by 100. The export divides by 100 with
                             ' integer division, so the last two digits of a new value are lost on
                             ' the way back.
-                            dr(dc.ColumnName.ToString) = ds1.Tables(0).Rows(x)(dc.ColumnName.ToString) * 100
+                            dr(dc.ColumnName) = ds1.Tables(0).Rows(x)(dc.ColumnName) * 100
                         Case Else
-                            dr(dc.ColumnName.ToString) = ds1.Tables(0).Rows(x)(dc.ColumnName.ToString)
+                            dr(dc.ColumnName) = ds1.Tables(0).Rows(x)(dc.ColumnName)
 
                     End Select
 

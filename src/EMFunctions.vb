@@ -7,18 +7,16 @@ Module EMFunctions
     ''' in table order.
     ''' </summary>
     Sub FillDown()
-        Dim tb As New DataTable()
         ''Chek selected cells
         Dim selectedColumns As ArrayList
-        Dim selCells As New SelectedCellsCollection()
-        Dim cellsNum As Integer
+        Dim selectedRowCount As Integer
         Select Case globals.frmMain.UltraGrid1.Selected.Rows.Count
             Case Is > 1
-                cellsNum = globals.frmMain.UltraGrid1.Selected.Rows.Count
+                selectedRowCount = globals.frmMain.UltraGrid1.Selected.Rows.Count
                 Dim v As DataRow
                 v = globals.gridDataTable.Rows(globals.frmMain.UltraGrid1.Selected.Rows(0).Index)
                 ' Copies the first selected row onto every selected row, itself included.
-                For j = 0 To cellsNum - 1
+                For j = 0 To selectedRowCount - 1
                     changeRowValue(globals.frmMain.UltraGrid1.Selected.Rows(j).Index, v)
                 Next
             Case 1 ''''single row selected
@@ -39,10 +37,10 @@ Module EMFunctions
                         For j = 0 To globals.frmMain.UltraGrid1.Selected.Cells.Count - 1
                             val = globals.frmMain.UltraGrid1.Selected.Cells(j).Text
 
-                            For Each rrr As UltraGridRow In globals.frmMain.UltraGrid1.Rows
+                            For Each gridRow As UltraGridRow In globals.frmMain.UltraGrid1.Rows
 
-                                If rrr.IsFilteredOut = False And rrr.Index >= globals.frmMain.UltraGrid1.Selected.Cells(j).Row.Index Then
-                                    changeFieldValue(rrr.Index, globals.frmMain.UltraGrid1.Selected.Cells(j).Column.Header.Caption, val)
+                                If gridRow.IsFilteredOut = False And gridRow.Index >= globals.frmMain.UltraGrid1.Selected.Cells(j).Row.Index Then
+                                    changeFieldValue(gridRow.Index, globals.frmMain.UltraGrid1.Selected.Cells(j).Column.Header.Caption, val)
                                 End If
 
                             Next
@@ -64,9 +62,9 @@ Module EMFunctions
     Function massiveRowFillDown()
         Dim v As DataRow
         v = globals.gridDataTable.Rows(globals.frmMain.UltraGrid1.Selected.Rows(0).Index)
-        For Each rrr As UltraGridRow In globals.frmMain.UltraGrid1.Rows
-            If rrr.IsFilteredOut = False And rrr.Index >= globals.frmMain.UltraGrid1.Selected.Rows(0).Index Then
-                changeRowValue(rrr.Index, v)
+        For Each gridRow As UltraGridRow In globals.frmMain.UltraGrid1.Rows
+            If gridRow.IsFilteredOut = False And gridRow.Index >= globals.frmMain.UltraGrid1.Selected.Rows(0).Index Then
+                changeRowValue(gridRow.Index, v)
             End If
         Next
 

@@ -13,7 +13,6 @@ Public Class FXGEN
     Sub init()
 
         Dim frm As New frm_about
-        Dim s As String = frm.Label1.Text
         frm.Label1.Text = "Loading Resources...."
 
         frm.Show()

@@ -198,7 +198,6 @@ Public Class MDBDatabase
 
         conn = New OleDbConnection(strConn)
 
-        Dim dtr As OleDbDataReader
         Dim str As String = ""
         Dim strFileInfo As String = ""
         ' For "SCX" there are no statements to run, so nothing is written.
@@ -244,7 +243,6 @@ Public Class MDBDatabase
         End Try
         conn.Close()
 
-        dtr = Nothing
         conn = Nothing
 
         Return True

@@ -46,11 +46,11 @@ Public Class MRU
     Public Function load(ByVal path As String) As Boolean
         Try
             Using fs As System.IO.FileStream = New System.IO.FileStream(path, System.IO.FileMode.Open)
-                Dim wr As System.IO.BinaryReader = New System.IO.BinaryReader(fs)
-                Dim cnt As Short = wr.ReadInt16()
-                For Cname As Short = 0 To cnt - 1
+                Dim reader As System.IO.BinaryReader = New System.IO.BinaryReader(fs)
+                Dim cnt As Short = reader.ReadInt16()
+                For i As Short = 0 To cnt - 1
                     Dim st As String
-                    st = wr.ReadString()
+                    st = reader.ReadString()
                     ' Paths whose file is gone are skipped; the rest append to the current items.
                     If System.IO.File.Exists(st) Then
                         addItem(st)

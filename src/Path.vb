@@ -9,9 +9,7 @@ Module Path
     ''' False if any of \ / : * ? " &lt; &gt; | appears. An empty name counts as valid.
     ''' </summary>
     Function IsFilenameValid(ByVal inputFileName As String) As Boolean
-        Dim r As Match = Regex.Match(inputFileName, "[\\\/\:\*\?\" + Convert.ToChar(34) + "\<\>\|]")
-
-        Return Not r.Success
+        Return Not Regex.Match(inputFileName, "[\\\/\:\*\?\" + Convert.ToChar(34) + "\<\>\|]").Success
     End Function
     Function cleanFileName(ByVal inputFileName As String) As String
     End Function

@@ -23,7 +23,7 @@ Module Toolbars
     ''' whether the user can detach it as a floating window.
     ''' </summary>
     Public Sub CreateMenu(ByVal toolbarManager As UltraToolbarsManager, ByVal toolbar As String, ByVal name As String, ByVal Caption As String, ByVal sidestrip As String, ByVal tearaway As Boolean)
-        Dim juju As UltraToolbar
+        Dim myDestToolBar As UltraToolbar
         Dim menu As New PopupMenuTool(name)
         menu.SharedProps.Caption = Caption
         ' VB string comparison treats Nothing as equal to "", so Nothing and an empty string both
@@ -36,8 +36,8 @@ Module Toolbars
         ' AddTool takes an existing key.
         toolbarManager.Tools.Add(menu)
         ' The destination toolbar must already exist under this key.
-        juju = toolbarManager.Toolbars(toolbar)
-        juju.Tools.AddTool(name)
+        myDestToolBar = toolbarManager.Toolbars(toolbar)
+        myDestToolBar.Tools.AddTool(name)
 
     End Sub
 
@@ -56,14 +56,14 @@ Module Toolbars
     ''' given colour and shows image and text.
     ''' </summary>
     Public Sub CreateButtonOnToolbar(ByVal toolbarManager As UltraToolbarsManager, ByVal desttoolbar As String, ByVal tools As String, ByVal name As String, ByVal Caption As String, ByVal Shortcut As Shortcut, ByVal icon As String, ByVal isFirstInGroup As Boolean, ByVal enabled As Boolean, ByVal color As Color)
-        Dim ButtonHistorique As New ButtonTool(name)
-        ButtonHistorique.SharedProps.Caption = Caption
-        ButtonHistorique.SharedProps.Shortcut = Shortcut
+        Dim myButton As New ButtonTool(name)
+        myButton.SharedProps.Caption = Caption
+        myButton.SharedProps.Shortcut = Shortcut
         ' The literal "NONE" means no icon. Any other value is looked up through
         ' globals.Icons.getBitmap.
-        If Not icon = "NONE" Then ButtonHistorique.SharedProps.AppearancesSmall.Appearance.Image = globals.Icons.getBitmap(icon)
-        ButtonHistorique.Key = name
-        toolbarManager.Tools.Add(ButtonHistorique)
+        If Not icon = "NONE" Then myButton.SharedProps.AppearancesSmall.Appearance.Image = globals.Icons.getBitmap(icon)
+        myButton.Key = name
+        toolbarManager.Tools.Add(myButton)
         Dim mainToolbar As UltraToolbar
         mainToolbar = toolbarManager.Toolbars(desttoolbar)
         mainToolbar.Tools.AddTool(name)
@@ -84,12 +84,12 @@ Module Toolbars
     ''' instance of this key.
     ''' </summary>
     Public Sub CreateButtonTool(ByVal toolbarManager As UltraToolbarsManager, ByVal toolbar As String, ByVal tools As String, ByVal name As String, ByVal Caption As String, ByVal Shortcut As Shortcut, ByVal icon As String, ByVal isFirstInGroup As Boolean, ByVal enabled As Boolean)
-        Dim ButtonHistorique As New ButtonTool(name)
-        ButtonHistorique.SharedProps.Caption = Caption
-        ButtonHistorique.SharedProps.Shortcut = Shortcut
-        If Not icon = "NONE" Then ButtonHistorique.SharedProps.AppearancesSmall.Appearance.Image = globals.Icons.getBitmap(icon)
-        ButtonHistorique.Key = name
-        toolbarManager.Tools.Add(ButtonHistorique)
+        Dim myButton As New ButtonTool(name)
+        myButton.SharedProps.Caption = Caption
+        myButton.SharedProps.Shortcut = Shortcut
+        If Not icon = "NONE" Then myButton.SharedProps.AppearancesSmall.Appearance.Image = globals.Icons.getBitmap(icon)
+        myButton.Key = name
+        toolbarManager.Tools.Add(myButton)
         Dim toolFather As PopupMenuTool
         ' The parent key must name a PopupMenuTool already registered in this manager. Any other
         ' tool type makes DirectCast throw.
@@ -130,28 +130,28 @@ Module Toolbars
     ''' Adds a captioned text box to a toolbar, preceded by a label that repeats the caption.
     ''' </summary>
     Public Sub CreateTextBoxtoolonToolbar(ByVal toolbarManager As UltraToolbarsManager, ByVal desttoolbar As String, ByVal tools As String, ByVal name As String, ByVal Caption As String, ByVal icon As String, ByVal isFirstInGroup As Boolean, ByVal enabled As Boolean)
-        Dim juju4 As New TextBoxTool(name)
-        Dim juju5 As New Infragistics.Win.UltraWinToolbars.LabelTool("lbl_" & name)
-        juju4.SharedProps.Caption = Caption
-        juju4.SharedProps.Shortcut = Shortcut.None
-        If Not icon = "NONE" Then juju4.SharedProps.AppearancesSmall.Appearance.Image = globals.Icons.getBitmap(icon)
-        juju4.Key = name
-        juju4.SharedProps.Caption = Caption
-        juju4.Locked = False
-        juju4.InstanceProps.Caption = Caption
-        juju5.SharedProps.Caption = Caption
-        toolbarManager.Tools.Add(juju4)
-        toolbarManager.Tools.Add(juju5)
+        Dim myTextBox As New TextBoxTool(name)
+        Dim myLabel As New Infragistics.Win.UltraWinToolbars.LabelTool("lbl_" & name)
+        myTextBox.SharedProps.Caption = Caption
+        myTextBox.SharedProps.Shortcut = Shortcut.None
+        If Not icon = "NONE" Then myTextBox.SharedProps.AppearancesSmall.Appearance.Image = globals.Icons.getBitmap(icon)
+        myTextBox.Key = name
+        myTextBox.SharedProps.Caption = Caption
+        myTextBox.Locked = False
+        myTextBox.InstanceProps.Caption = Caption
+        myLabel.SharedProps.Caption = Caption
+        toolbarManager.Tools.Add(myTextBox)
+        toolbarManager.Tools.Add(myLabel)
 
-        Dim juju3 As UltraToolbar
-        juju3 = toolbarManager.Toolbars(desttoolbar)
+        Dim myDestToolBar As UltraToolbar
+        myDestToolBar = toolbarManager.Toolbars(desttoolbar)
         ' The label goes in before the text box, so it shows to its left. Its key is "lbl_" plus
         ' the tool name, so that key must not already be used.
-        juju3.Tools.AddTool("lbl_" & name)
-        juju3.Tools.AddTool(name)
-        juju3.Tools.Item(name).SharedProps.Enabled = enabled
+        myDestToolBar.Tools.AddTool("lbl_" & name)
+        myDestToolBar.Tools.AddTool(name)
+        myDestToolBar.Tools.Item(name).SharedProps.Enabled = enabled
         ' The group separator goes on the label, so it comes before the label and text box pair.
-        juju3.Tools.Item("lbl_" & name).InstanceProps.IsFirstInGroup = isFirstInGroup
+        myDestToolBar.Tools.Item("lbl_" & name).InstanceProps.IsFirstInGroup = isFirstInGroup
 
     End Sub
 

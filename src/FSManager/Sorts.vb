@@ -108,29 +108,23 @@ Namespace FSManager
         ''' </summary>
         Function GetSortsNames(ByVal sortType As FS_TYPES) As ArrayList
             Dim Sorts As DataSet = v_dataset
-            Dim count As Integer
             Dim SortsNames As New ArrayList
-            count = Sorts.Tables(0).Rows.Count
-            For j As Integer = 0 To count - 1
+            For j As Integer = 0 To Sorts.Tables(0).Rows.Count - 1
                 SortsNames.Add(Sorts.Tables(0).Rows(j).Item(1))
             Next
             Return SortsNames
         End Function
 
         Public Function GetSort(ByVal name As String, ByVal sortType As FS_TYPES) As DataRow
-            Dim r As DataRow
             ' Quotes are doubled for the filter expression. A missing name makes rows(0) throw,
             ' and with duplicate names only the first is returned.
             Dim rows() As DataRow = v_dataset.Tables(0).Select("Name='" & Replace(name, "'", "''") & "'")
-            r = rows(0)
-            Return r
+            Return rows(0)
         End Function
 
         Public Function GetSort(ByVal id As Integer, ByVal sortType As FS_TYPES) As DataRow
-            Dim r As DataRow
             Dim rows() As DataRow = v_dataset.Tables(0).Select("ID=" & id)
-            r = rows(0)
-            Return r
+            Return rows(0)
         End Function
 
         Public Function UpdateRowsValues(ByRef grid As UltraGrid)
@@ -154,8 +148,7 @@ Namespace FSManager
             If Not create Then
                 filename = filepath
                 FStype = type
-                Dim mStr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & filename
-                v_connection = New System.Data.OleDb.OleDbConnection(mStr)
+                v_connection = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & filename)
             End If
         End Sub
 
