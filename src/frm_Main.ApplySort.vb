@@ -16,7 +16,6 @@ Partial Public Class frm_Main
         Dim previews() As SortPreview
         Dim ActualCount As Integer = 0
         Dim b As Boolean
-        Dim Cnt As Integer
         Dim temp As SortPreview
         '
         'save
@@ -50,7 +49,6 @@ Partial Public Class frm_Main
         '
         'preview update
         UltraGrid1.DisplayLayout.Override.AllowColMoving = Infragistics.Win.UltraWinGrid.AllowColMoving.WithinBand
-        Cnt = 1
         UltraGrid1.DisplayLayout.Bands(0).SortedColumns.Clear()
         For m = 1 To ActualCount
             ' Positive ranks sort ascending and negative ranks descending.

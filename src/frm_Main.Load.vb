@@ -14,7 +14,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Partial Public Class frm_Main
 	Inherits System.Windows.Forms.Form
 
-#Region " vv - Windows Form Designer generated code "
+#Region " Windows Form Designer generated code "
 	Friend WithEvents PropertyGrid As VSDComponents.XPGContainer
 	Friend WithEvents TestingParameters As VSDComponents.XPGContainer
 
@@ -28,7 +28,7 @@ Partial Public Class frm_Main
 	Friend WithEvents DistributionViewerControl1 As DistributionViewer.DistributionViewerControl
 #End Region
 
-#Region " xx_Form Designer generated code"
+#Region " Row updated handlers"
 
 
 	Private Sub HandleRowUpdated(ByVal sender As Object, ByVal e As OleDbRowUpdatedEventArgs)
@@ -37,7 +37,7 @@ Partial Public Class frm_Main
 		' Updates, deletes and rows with other statuses keep their ID.
 		If e.Status = UpdateStatus.Continue And e.StatementType = StatementType.Insert Then
 			'Get the Identity column value
-			e.Row("ID") = Int32.Parse((cmdGetIdentity.ExecuteScalar()).ToString())
+			e.Row("ID") = Int32.Parse(cmdGetIdentity.ExecuteScalar().ToString())
 		End If
 
 		' Runs for every status, so the row is marked unchanged even when its update did not
@@ -52,7 +52,7 @@ Partial Public Class frm_Main
 
 		If e.Status = UpdateStatus.Continue And e.StatementType = StatementType.Insert Then
 			'Get the Identity column value
-			e.Row("ID") = Int32.Parse((cmdSortGetIdentity.ExecuteScalar()).ToString())
+			e.Row("ID") = Int32.Parse(cmdSortGetIdentity.ExecuteScalar().ToString())
 		End If
 
 		e.Row.AcceptChanges()
@@ -70,9 +70,9 @@ Partial Public Class frm_Main
 		' en-US is loaded first. The language named in visual.cfg then replaces it.
 		messages.language("en-US")
 
-		Dim v0File As New VSDSupport.VisualConfigFile
-		v0File.Load("visual.cfg")
-		messages.language(v0File.GetValue("language"))
+		Dim visualConfig As New VSDSupport.VisualConfigFile
+		visualConfig.Load("visual.cfg")
+		messages.language(visualConfig.GetValue("language"))
 
 		LoadIconSet("FxGenGrayscale")
 		'RECENT FILES
@@ -271,8 +271,6 @@ Partial Public Class frm_Main
 	Dim libraryIsModified As Boolean
 	Private Sub UltraToolbarsManager1_AfterToolCloseup(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinToolbars.ToolDropdownEventArgs) Handles UltraToolbarsManager1.AfterToolCloseup
 
-		Dim sortRow As DataRow
-
 		' Every tool closeup is ignored until an effect manager file is set.
 		If IsNothing(EffectManagerfile) Then
 			Return
@@ -282,11 +280,9 @@ Partial Public Class frm_Main
 			Case "SortCombo"
 				' An empty sort name skips the lookup, so ApplySort is never called with an
 				' empty name.
-				If CType(CType(e.Tool, ComboBoxTool), TextBoxTool).Text <> "" Then
+				If CType(e.Tool, ComboBoxTool).Text <> "" Then
 
-					sortRow = SortFile.GetSort(CType(CType(e.Tool, ComboBoxTool), TextBoxTool).Text, FSManager.FS_TYPES.EFFECTSORT)
-
-					ApplySort(sortRow)
+					ApplySort(SortFile.GetSort(CType(e.Tool, ComboBoxTool).Text, FSManager.FS_TYPES.EFFECTSORT))
 				End If
 		End Select
 	End Sub

@@ -109,7 +109,6 @@ Partial Public Class frm_Main
                     MsgBox("Unable to find a valid Effects Manager to Export", MsgBoxStyle.Critical, "ERROR")
                 End If
             Case "MnuFXGEMSortOpen"
-                Dim SortsComponent As DataSet
                 Dim sw As New OpenFileDialog()
                 With sw
                     .Filter = messages.getMessage("FXGMSGFilterEffectsSort") & " (*.esr)|*.esr"
@@ -120,10 +119,8 @@ Partial Public Class frm_Main
                     .DereferenceLinks = True
                     .ShowDialog(Me)
                     If sw.FileName <> "" Then
-                        SortsComponent = New DataSet
                         SortFile = New FSManager.Sorts(sw.FileName, FS_TYPES.SCRIPTSORT, False)
-                        SortsComponent = SortFile.GetSorts(FS_TYPES.EFFECTSORT)
-                        UltraGrid2.DataSource = SortsComponent
+                        UltraGrid2.DataSource = SortFile.GetSorts(FS_TYPES.EFFECTSORT)
                         UltraGrid2.Text = SortFile.filename
                         ' The sort grid's pane is shown and brought to the front after binding.
                         ' RowSelect and ellipsis trimming are applied again each time a file is
@@ -153,7 +150,6 @@ Partial Public Class frm_Main
                     .DereferenceLinks = True
                     .ShowDialog(Me)
                     If sw.FileName <> "" Then
-                        Dim SortsComponent As DataSet
                         ' File.Copy below is called without overwrite, so an existing file at the
                         ' chosen path is deleted first. The overwrite prompt has already asked
                         ' about this.
@@ -168,10 +164,8 @@ Partial Public Class frm_Main
                         Catch
                             MsgBox(Err.Description)
                         End Try
-                        SortsComponent = New DataSet
                         SortFile = New FSManager.Sorts(sw.FileName, FS_TYPES.SCRIPTSORT, False)
-                        SortsComponent = SortFile.GetSorts(FS_TYPES.EFFECTSORT)
-                        UltraGrid2.DataSource = SortsComponent
+                        UltraGrid2.DataSource = SortFile.GetSorts(FS_TYPES.EFFECTSORT)
                         UltraGrid2.Text = SortFile.filename
                         UltraDockManager1.ControlPanes.Item("EffectsSortGrid").Show()
                         Me.UltraDockManager1.ControlPanes.Item("EffectsSortGrid").Activate()
@@ -186,13 +180,11 @@ Partial Public Class frm_Main
                     End If
                 End With
             Case "MnuFXGEMNew"
-                Dim EffectsComponent As DataSet
                 Dim NewEMfilename As String = DbManagement.newEM()
-                EffectsComponent = New DataSet
                 EffectManagerfile = New DataBasesManagement(DataBasesManagement.SD_DatabaseTypes.EFFECTMANAGER)
                 EffectManagerfile.filename = NewEMfilename
                 EffectManagerfile.Init()
-                EffectsComponent = EffectManagerfile.GetRecords("EFFECTS")
+                EffectManagerfile.GetRecords("EFFECTS")
                 ' The grid is bound to a table filled by the data adapter, not to the DataSet that
                 ' GetRecords returns.
                 gridDataTable = New DataTable
@@ -246,14 +238,13 @@ Partial Public Class frm_Main
                             ' the new file. The process is not waited for.
                             DbManagement.createEffectsDatabase510(sw.FileName)
                             DbManagement.exportEffectsDataBase(EffectManagerfile.filename, sw.FileName)
-                            Dim processName As New Process
-                            Dim appname As String = Path.AppPath() & "\dbfix.exe "
-                            processName.StartInfo.FileName = appname
-                            processName.StartInfo.Arguments = sw.FileName
+                            Dim dbFixProcess As New Process
+                            dbFixProcess.StartInfo.FileName = Path.AppPath() & "\dbfix.exe "
+                            dbFixProcess.StartInfo.Arguments = sw.FileName
                             ' This inner Try reports only a failure to start dbfix.exe. Errors
                             ' while creating or exporting the database reach the outer Catch.
                             Try
-                                processName.Start()
+                                dbFixProcess.Start()
                             Catch ex As Exception
                                 MsgBox(Err.Description, MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
                             End Try
@@ -265,7 +256,6 @@ Partial Public Class frm_Main
             Case "MnuFXGEMFilldown"
                 Call FillDown()
             Case "MnuFXGEMOpen"
-                Dim myEffectManagerData As DataSet
                 Dim sw As New OpenFileDialog()
                 With sw
                     .Filter = messages.getMessage("FXGMSGFilterEMFiles") & " (*.efx)|*.efx"
@@ -308,11 +298,10 @@ Partial Public Class frm_Main
                         Else
                             dbFileName = sw.FileName
                         End If
-                        myEffectManagerData = New DataSet
                         EffectManagerfile = New DataBasesManagement(DataBasesManagement.SD_DatabaseTypes.EFFECTMANAGER)
                         EffectManagerfile.filename = dbFileName
                         EffectManagerfile.Init()
-                        myEffectManagerData = EffectManagerfile.GetRecords("EFFECTS")
+                        EffectManagerfile.GetRecords("EFFECTS")
                         gridDataTable = New DataTable
                         EffectManagerfile.dataAdapter.Fill(gridDataTable)
                         UltraGrid1.Text = EffectManagerfile.filename
@@ -761,9 +750,9 @@ Partial Public Class frm_Main
                 If (Layers_Tree.SelectedNode Is Nothing) OrElse (CDbl(Layers_Tree.SelectedNode.Key) = 0) Then
                     Beep()
                 Else
-                    Dim parentNode As Integer
+                    Dim parentId As Integer
                     ' The copy goes under the same parent as the source, so it becomes a sibling.
-                    parentNode = CInt(Layers_Tree.SelectedNode.Parent.Key)
+                    parentId = CInt(Layers_Tree.SelectedNode.Parent.Key)
                     Dim newLayer As Layer
                     ' Each case builds an empty layer of the source's own type, copies the source
                     ' into it and adds it. An unlisted type leaves the command before anything is
@@ -772,35 +761,35 @@ Partial Public Class frm_Main
                         Case ShellLayer.LayerType.STAR
                             newLayer = New StarLayer()
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case ShellLayer.LayerType.SHELL
                             newLayer = New ShellLayer
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case ShellLayer.LayerType.PATTERN
                             newLayer = New PatternLayer
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case ShellLayer.LayerType.DELAY
                             newLayer = New DelayLayer
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case ShellLayer.LayerType.REPEAT
                             newLayer = New RepeatLayer
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case ShellLayer.LayerType.BEHAVIOR
                             newLayer = New BehaviorLayer
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case ShellLayer.LayerType.SOUND
                             newLayer = New SoundLayer
                             newLayer.CopyLayer(currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)))
-                            currentEffect.AddLayer(parentNode, newLayer)
+                            currentEffect.AddLayer(parentId, newLayer)
                         Case Else
                             Exit Sub
                     End Select
-                    Dim parentLayer As Layer = currentEffect.GetLayer(parentNode)
+                    Dim parentLayer As Layer = currentEffect.GetLayer(parentId)
                     Dim i As Integer = 1
                     Dim newName As String = ""
                     Dim Found As Boolean = True
@@ -818,7 +807,7 @@ Partial Public Class frm_Main
                         ' was already added under the parent.
                         newName = newLayer.name + " " + i.ToString
                         For iterator = 0 To parentLayer.childrenList.Count - 1
-                            tempLayer = CType(parentLayer.childrenList.Item(iterator), Layer)
+                            tempLayer = parentLayer.childrenList.Item(iterator)
                             If newName.Equals(tempLayer.name) Then
                                 i = i + 1
                                 Found = True
@@ -905,32 +894,30 @@ Partial Public Class frm_Main
             Case "MnuFXGExportAll"
                 Dim fx As New fxFile
                 Dim fld As New FolderBrowserDialog
-                Dim dr As DialogResult
                 Dim folder As String
                 Dim ed As EffectDescription
 
-                Dim dlgCounter As Integer
+                Dim itemIndex As Integer
                 Dim filename As String
 
                 fld.ShowNewFolderButton = True
-                dr = fld.ShowDialog()
-                If dr = DialogResult.OK Then
+                If fld.ShowDialog() = DialogResult.OK Then
                     folder = fld.SelectedPath
                     ' We export both effects and patterns
                     ' Start with effects, then patterns
-                    For dlgCounter = 0 To currentLibrary.ShellLibrary.GetShellCount - 1
+                    For itemIndex = 0 To currentLibrary.ShellLibrary.GetShellCount - 1
                         ' Effects are written first, then patterns, each to "<folder>\<cleaned
                         ' name>.fx". Two items whose names clean to the same text get the same
                         ' path.
-                        filename = currentLibrary.ShellLibrary.GetShell(dlgCounter).Name
+                        filename = currentLibrary.ShellLibrary.GetShell(itemIndex).Name
                         fx.filename = folder & "\" & cleanName(filename) & ".fx"
                         ed = New EffectDescription
                         ed.name = filename
                         ed.type = EFFECT_TYPE.EFFECTTYPE_EFFECT
                         fx.save(ed)
                     Next
-                    For dlgCounter = 0 To currentLibrary.PatternLibrary.GetPatternCount - 1
-                        filename = currentLibrary.PatternLibrary.GetPattern(dlgCounter).Name
+                    For itemIndex = 0 To currentLibrary.PatternLibrary.GetPatternCount - 1
+                        filename = currentLibrary.PatternLibrary.GetPattern(itemIndex).Name
                         fx.filename = folder & "\" & cleanName(filename) & ".fx"
                         ed = New EffectDescription
                         ed.name = filename
@@ -941,16 +928,14 @@ Partial Public Class frm_Main
             Case "MnuFXGImportFolder"
                 Dim fx As New fxFile
                 Dim fld As New FolderBrowserDialog
-                Dim dr As DialogResult
                 Dim folder As String
 
-                Dim dlgCounter As Integer
+                Dim itemIndex As Integer
                 Dim filename As String
                 Dim files() As String
 
                 fld.ShowNewFolderButton = True
-                dr = fld.ShowDialog()
-                If dr = DialogResult.OK Then
+                If fld.ShowDialog() = DialogResult.OK Then
                     folder = fld.SelectedPath
                     ' Only .fx files directly in the chosen folder are read. Subfolders are not
                     ' searched.
@@ -973,14 +958,14 @@ Partial Public Class frm_Main
                     Call globals.frmMain.Library_tree.GetNodeByKey("ROOT").Nodes.Add("EFFECTS", "EFFECTS")
                     Call globals.frmMain.Library_tree.GetNodeByKey("ROOT").Nodes.Add("PATTERNS", "PATTERNS")
 
-                    For dlgCounter = 0 To globals.currentLibrary.ShellLibrary.GetShellCount - 1
-                        Call globals.frmMain.Library_tree.GetNodeByKey("EFFECTS").Nodes.Add(globals.currentLibrary.ShellLibrary.GetShell(dlgCounter).Name, globals.currentLibrary.ShellLibrary.GetShell(dlgCounter).Name)
-                        globals.frmMain.Library_tree.GetNodeByKey(globals.currentLibrary.ShellLibrary.GetShell(dlgCounter).Name).Image = globals.Icons.getBitmap("ICO_SHELL")
+                    For itemIndex = 0 To globals.currentLibrary.ShellLibrary.GetShellCount - 1
+                        Call globals.frmMain.Library_tree.GetNodeByKey("EFFECTS").Nodes.Add(globals.currentLibrary.ShellLibrary.GetShell(itemIndex).Name, globals.currentLibrary.ShellLibrary.GetShell(itemIndex).Name)
+                        globals.frmMain.Library_tree.GetNodeByKey(globals.currentLibrary.ShellLibrary.GetShell(itemIndex).Name).Image = globals.Icons.getBitmap("ICO_SHELL")
 
                     Next
-                    For dlgCounter = 0 To globals.currentLibrary.PatternLibrary.GetPatternCount - 1
-                        Call globals.frmMain.Library_tree.GetNodeByKey("PATTERNS").Nodes.Add(globals.currentLibrary.PatternLibrary.GetPattern(dlgCounter).Name, globals.currentLibrary.PatternLibrary.GetPattern(dlgCounter).Name)
-                        globals.frmMain.Library_tree.GetNodeByKey(globals.currentLibrary.PatternLibrary.GetPattern(dlgCounter).Name).Image = globals.Icons.getBitmap("ICO_PATTERN")
+                    For itemIndex = 0 To globals.currentLibrary.PatternLibrary.GetPatternCount - 1
+                        Call globals.frmMain.Library_tree.GetNodeByKey("PATTERNS").Nodes.Add(globals.currentLibrary.PatternLibrary.GetPattern(itemIndex).Name, globals.currentLibrary.PatternLibrary.GetPattern(itemIndex).Name)
+                        globals.frmMain.Library_tree.GetNodeByKey(globals.currentLibrary.PatternLibrary.GetPattern(itemIndex).Name).Image = globals.Icons.getBitmap("ICO_PATTERN")
                     Next
                     globals.frmMain.Library_tree.ExpandAll()
                     libraryIsModified = True
@@ -1021,8 +1006,7 @@ Partial Public Class frm_Main
 
             Case "MnuFXGDormeZaWebSite"
                 Dim IVInternetSite As New Process
-                Dim processName As String = "http://www.vendor.example"
-                IVInternetSite.StartInfo.FileName = processName
+                IVInternetSite.StartInfo.FileName = "http://www.vendor.example"
                 Try
                     IVInternetSite.Start()
                 Catch ex As Exception
@@ -1030,8 +1014,7 @@ Partial Public Class frm_Main
                 End Try
             Case "MnuFXGShowDirectorWebSite"
                 Dim SDInternetSite As New Process
-                Dim processName As String = "http://www.vendor.example/showdirector"
-                SDInternetSite.StartInfo.FileName = processName
+                SDInternetSite.StartInfo.FileName = "http://www.vendor.example/showdirector"
                 Try
                     SDInternetSite.Start()
                 Catch ex As Exception
@@ -1042,12 +1025,12 @@ Partial Public Class frm_Main
                 AboutInfo.ShowDialog()
             Case "MnuFXGUserGuide"
                 ' Set up the process I want to activate
-                Dim processName As New Process
+                Dim helpProcess As New Process
                 ' The help file is looked for in the program's folder. Failure to open it shows the
                 ' error.
-                processName.StartInfo.FileName = Path.AppPath() & "\fxgen.chm"
+                helpProcess.StartInfo.FileName = Path.AppPath() & "\fxgen.chm"
                 Try
-                    processName.Start()
+                    helpProcess.Start()
                 Catch ex As Exception
                     MsgBox(Err.Description, MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
                 End Try
