@@ -1,5 +1,4 @@
 Imports Localization.SDLocalization
-Imports TestViewerParams
 Imports VSDSupport
 Imports System.Runtime.InteropServices
 Imports System.Data.OleDb

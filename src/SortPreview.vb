@@ -4,14 +4,6 @@ Imports Infragistics.Win.UltraWinDock
 Imports Infragistics.Win.UltraWinToolbars
 Imports Microsoft.VisualBasic
 
-Imports FXGEN.FXConfig.FXConfiguration
-Imports FXGEN.Config.Config
-Imports FXGEN.AudioFile
-Imports FXGEN.EmSndAudioFile
-Imports FXGEN.Producer
-Imports FXGEN.Utility
-
-
 ''' <summary>
 ''' As a Structure, assigning or passing it copies all three fields, so changes to a copy never
 ''' reach the original.

@@ -22,7 +22,6 @@ Imports Infragistics.Win.UltraWinStatusBar
 Imports System.Data.OleDb
 Imports TestViewer
 Imports Producer
-Imports FXGEN.PropertyGridManagement
 Imports FXGEN.Toolbars
 Imports FXGEN.EffectsManagement
 Imports VSDSupport.EffectDescription

@@ -9,7 +9,6 @@ Imports Localization
 Imports System.io
 Imports Infragistics.Win.UltraWinToolbars
 Imports Infragistics.Win
-Imports Algorithms
 
 Partial Public Class frm_Main
     Inherits System.Windows.Forms.Form
