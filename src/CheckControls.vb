@@ -22,8 +22,7 @@ Module CheckControls
     ''' gives 2, and empty gives 0.
     ''' </summary>
     Function colorsInstring(ByVal colorstring As String) As Integer
-        Dim i As Integer = (colorstring.Length + 1) \ 7
-        Return i
+        Return (colorstring.Length + 1) \ 7
     End Function
 
     ''' <summary>
@@ -34,29 +33,29 @@ Module CheckControls
     ''' if they have none.
     ''' </summary>
     Public Function scanLayersForColorIndexes(ByVal l As Layer, ByVal base As Integer) As Integer
-        Dim ret, sum, params, maxret As Integer
+        Dim ret, sum, colorsUsed, maxret As Integer
         Dim s As StarLayer
         Dim sh As ShellLayer, i As Integer
-        If l.type = 1 Then
+        If l.type = VSDSupport.TPELayers.PARTICLE Then
             s = l
             ret = s.ColorIndex + base
             For i = 0 To particlesArray.Count - 1
                 If DirectCast(particlesArray(i), String) = s.particleName Then
-                    params = pm.GetParticleColorsUsed(i)
+                    colorsUsed = pm.GetParticleColorsUsed(i)
                     Exit For
                 End If
             Next
-            sum = ret + params
+            sum = ret + colorsUsed
             For i = 0 To l.childrenList.Count - 1
                 maxret = scanLayersForColorIndexes(l.childrenList(i), s.ColorIndex + base)
                 If maxret > sum Then sum = maxret
             Next
             Return sum
-        ElseIf l.type = 2 Then
+        ElseIf l.type = VSDSupport.TPELayers.SHELL Then
             sh = l
             ret = sh.colorIndex + base
-            params = scanLayersForColorIndexes(currentLibrary.ShellLibrary.GetShell(sh.effectName).GetLayer(0), 0)
-            Return ret + params
+            colorsUsed = scanLayersForColorIndexes(currentLibrary.ShellLibrary.GetShell(sh.effectName).GetLayer(0), 0)
+            Return ret + colorsUsed
         End If
         sum = base
         For i = 0 To l.childrenList.Count - 1

@@ -8,10 +8,9 @@ Module DistributionViewerHelper
     Public Function scanLayerForDistributionData(ByVal l As Layer)
         Dim d As New DistributionViewer.DistributionData
         Dim s As New StarLayer
-        Dim sh As New ShellLayer
         Dim i As Integer
         Select Case l.type
-            Case 1
+            Case VSDSupport.TPELayers.PARTICLE
                 s = l
                 d.alpha = s.distribution.alpha
                 d.beta = s.distribution.beta

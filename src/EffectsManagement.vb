@@ -184,11 +184,10 @@ Module EffectsManagement
                 lay.layerColor = RGB(255, 255, 255)
                 lay.layerStep = 0
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
-                nodeTag.LayerID = z
                 nodeTag.LayerID = z
 
                 frmMain.Layers_Tree.SelectedNode.Nodes.Add(messages.getMessage("FXGCTStar"), CStr(z))
@@ -198,7 +197,7 @@ Module EffectsManagement
                 Dim lay As New VSDSupport.BehaviorLayer
                 lay.name = messages.getMessage("FXGCTBehavior")
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
@@ -212,7 +211,7 @@ Module EffectsManagement
                 lay.layerColor = RGB(255, 255, 255)
                 lay.layerStep = 0
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
@@ -227,7 +226,7 @@ Module EffectsManagement
                 lay.layerColor = RGB(255, 255, 255)
                 lay.layerStep = 0
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
@@ -240,7 +239,7 @@ Module EffectsManagement
                 Dim lay As New VSDSupport.DelayLayer
                 lay.name = messages.getMessage("FXGCTDelay")
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
@@ -253,7 +252,7 @@ Module EffectsManagement
                 Dim lay As New VSDSupport.RepeatLayer
                 lay.name = messages.getMessage("FXGCTRepeat")
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
@@ -266,7 +265,7 @@ Module EffectsManagement
                 Dim lay As New VSDSupport.SoundLayer
                 lay.name = messages.getMessage("FXGCTSound")
                 If Not frmMain.Layers_Tree.SelectedNode.Key = 0 Then
-                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt((frmMain.Layers_Tree.SelectedNode.Key)), lay)
+                    z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(CInt(frmMain.Layers_Tree.SelectedNode.Key), lay)
                 Else
                     z = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).AddLayer(0, lay)
                 End If
@@ -367,7 +366,7 @@ Module EffectsManagement
 
         newname = newname & " " & cont
         newShell.Name = newname
-        Return (newShell)
+        Return newShell
     End Function
 
 
@@ -397,7 +396,7 @@ Module EffectsManagement
 
         newname = newname & " " & cont
         newPattern.Name = newname
-        Return (newPattern)
+        Return newPattern
     End Function
 
     ''' <summary>
@@ -405,10 +404,10 @@ Module EffectsManagement
     ''' whose color string is "FF0000", it is "shoot(Comet 1*FF0000*0*0)".
     ''' </summary>
     Sub AssignVisualReference(ByVal e As Shell, ByVal row As Infragistics.Win.UltraWinGrid.UltraGridRow)
-        Dim effname, efPCA, visualReference As String
+        Dim effname, colorString, visualReference As String
         effname = e.Name
-        efPCA = reBuildColorString(e)
-        visualReference = "shoot(" & effname & "*" & efPCA & "*0*0)"
+        colorString = reBuildColorString(e)
+        visualReference = "shoot(" & effname & "*" & colorString & "*0*0)"
         changeFieldValue(row.Index, "VISUALREFERENCE", visualReference)
     End Sub
 
@@ -416,10 +415,10 @@ Module EffectsManagement
     ''' Patterns carry no color string here, so "000000" is always used.
     ''' </summary>
     Sub AssignVisualReference(ByVal e As Pattern, ByVal row As Infragistics.Win.UltraWinGrid.UltraGridRow)
-        Dim effname, efPCA, visualReference As String
+        Dim effname, colorString, visualReference As String
         effname = e.Name
-        efPCA = "000000"
-        visualReference = "shoot(" & effname & "*" & efPCA & "*0*0)"
+        colorString = "000000"
+        visualReference = "shoot(" & effname & "*" & colorString & "*0*0)"
         changeFieldValue(row.Index, "VISUALREFERENCE", visualReference)
     End Sub
 
@@ -429,10 +428,10 @@ Module EffectsManagement
     ''' </summary>
     Sub AssignVisualReferenceAndData(ByVal e As Shell, ByVal row As Infragistics.Win.UltraWinGrid.UltraGridRow)
         If IsNothing(e) OrElse e.Name = "" Then Exit Sub
-        Dim effname, efPCA, visualReference As String
+        Dim effname, colorString, visualReference As String
         effname = e.Name
-        efPCA = reBuildColorString(e)
-        visualReference = "shoot(" & effname & "*" & efPCA & "*0*0)"
+        colorString = reBuildColorString(e)
+        visualReference = "shoot(" & effname & "*" & colorString & "*0*0)"
         changeFieldValue(row.Index, "VISUALREFERENCE", visualReference)
         changeFieldValue(row.Index, "EFFECTDESCRIPTION", e.Description)
         changeFieldValue(row.Index, "EFFECTTYPE", e.Name)
@@ -445,10 +444,10 @@ Module EffectsManagement
     ''' </summary>
     Sub AssignVisualReferenceAndData(ByVal e As Pattern, ByVal row As Infragistics.Win.UltraWinGrid.UltraGridRow)
         If IsNothing(e) OrElse e.Name = "" Then Exit Sub
-        Dim effname, efPCA, visualReference As String
+        Dim effname, colorString, visualReference As String
         effname = e.Name
-        efPCA = "000000"
-        visualReference = "shoot(" & effname & "*" & efPCA & "*0*0)"
+        colorString = "000000"
+        visualReference = "shoot(" & effname & "*" & colorString & "*0*0)"
         changeFieldValue(row.Index, "VISUALREFERENCE", visualReference)
         changeFieldValue(row.Index, "EFFECTTYPE", e.Name)
         changeFieldValue(row.Index, "CAL", TestingParams.Caliber)
@@ -461,16 +460,16 @@ Module EffectsManagement
     ''' building the color string.
     ''' </summary>
     Function getVisualReference(ByVal e As Shell) As String
-        Dim effname, efPCA, visualReference As String
-        If IsNothing(e) OrElse e.Name = "" Then Return (Nothing)
+        Dim effname, colorString, visualReference As String
+        If IsNothing(e) OrElse e.Name = "" Then Return Nothing
         Try
             effname = e.Name
-            efPCA = reBuildColorString(e)
-            visualReference = "shoot(" & effname & "*" & efPCA & "*0*0)"
+            colorString = reBuildColorString(e)
+            visualReference = "shoot(" & effname & "*" & colorString & "*0*0)"
         Catch
-            Return (Nothing)
+            Return Nothing
         End Try
-        Return (visualReference)
+        Return visualReference
     End Function
 
     ''' <summary>
@@ -478,16 +477,16 @@ Module EffectsManagement
     ''' "000000".
     ''' </summary>
     Function getVisualReference(ByVal e As Pattern) As String
-        Dim effname, efPCA, visualReference As String
-        If IsNothing(e) OrElse e.Name = "" Then Return (Nothing)
+        Dim effname, colorString, visualReference As String
+        If IsNothing(e) OrElse e.Name = "" Then Return Nothing
         Try
             effname = e.Name
-            efPCA = "000000"
-            visualReference = "shoot(" & effname & "*" & efPCA & "*0*0)"
+            colorString = "000000"
+            visualReference = "shoot(" & effname & "*" & colorString & "*0*0)"
         Catch
-            Return (Nothing)
+            Return Nothing
         End Try
-        Return (visualReference)
+        Return visualReference
     End Function
 
 End Module

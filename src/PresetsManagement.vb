@@ -14,7 +14,6 @@ Module PresetsManagement
     Public Function addPreset(ByVal name As String, ByVal alfa As Integer, ByVal beta As Integer, ByVal width As Integer, ByVal height As Integer, ByVal surfaceType As Integer, ByVal creationType As Integer) As Integer
         ' returns the index in presetArray of the added preset
         Dim p As New Preset()
-        Dim result As Integer
         p.name = name
         p.alfa = alfa
         p.beta = beta
@@ -22,8 +21,7 @@ Module PresetsManagement
         p.height = height
         p.creationType = creationType
         p.surfaceType = surfaceType
-        result = presetArray.Add(p)
-        Return result
+        Return presetArray.Add(p)
     End Function
 
     ''' <summary>
@@ -97,7 +95,6 @@ Module PresetsManagement
         Dim i As Integer
         Dim presetName As String = "User Defined"
         For i = 0 To presetArray.Count - 1
-            pResult = New Preset
             pResult = CType(presetArray(i), Preset)
             If pResult.alfa = p.alfa And _
                  pResult.beta = p.beta And _

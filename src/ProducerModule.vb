@@ -14,7 +14,6 @@ Module ProducerModule
             Case TestViewerParams.testing.CURRENTEFFECT
                 p.caliber = TestingParams.Caliber
                 t = New TimeOp
-                t.milliseconds = TestingParams.duration
                 t = t.toTime(TestingParams.duration)
                 p.duration.hh = t.hh
                 p.duration.mm = t.mm
@@ -150,7 +149,6 @@ Module ProducerModule
                 shellToTest = currentLibrary.ShellLibrary.GetShell(p.effectName)
                 p.caliber = caliber
                 t = New TimeOp
-                t.milliseconds = duration
                 t = t.toTime(duration)
                 p.duration.hh = t.hh
                 p.duration.mm = t.mm
@@ -180,8 +178,6 @@ Module ProducerModule
         Dim params As New Producer.ProducerEffectParams
 
         params = fillProducerParams(from, camera)
-
-        producer = New Producer.EffectProducerForm
 
         producer.RunProducer(params)
     End Sub

@@ -84,7 +84,7 @@ Module PropertiesInspector
 
 
                 'Capa estrella
-            Case 1
+            Case VSDSupport.TPELayers.PARTICLE
                 ' traceLayer starts as a fresh StarLayer only so the first AddChildItem has a
                 ' value to show. It is replaced by the selected layer on the next line. The item's
                 ' Value is set again after the particle list is filled.
@@ -337,7 +337,7 @@ Module PropertiesInspector
                 mainItem.Tag = tag
 
                 'Capa shell
-            Case 2
+            Case VSDSupport.TPELayers.SHELL
                 ' This follows the same order as the star case. A fresh ShellLayer supplies the
                 ' first item, then the selected layer is read, then the library names are added,
                 ' then Value is set.
@@ -537,7 +537,7 @@ Module PropertiesInspector
 
 
                 'Capa Patron
-            Case 7
+            Case VSDSupport.TPELayers.PATTERN
                 ' Same order as the star and shell cases: a fresh PatternLayer for the first item,
                 ' then the selected layer. All pattern items here have empty descriptions.
                 Dim traceLayer As New VSDSupport.PatternLayer
@@ -598,7 +598,7 @@ Module PropertiesInspector
                 mainItem.Tag = tag
 
                 'Capa demora
-            Case 3
+            Case VSDSupport.TPELayers.DELAY
 
                 CategoryLayerValues = frmMain.PropertyGrid.propertyGrid.AddCategory(messages.getMessage("PIDelayProperties"))
                 CategoryLayerValues.Expanded = True
@@ -622,7 +622,7 @@ Module PropertiesInspector
                 tag.LayerID = frmMain.Layers_Tree.SelectedNode.Key
                 tag.type = PropertyTag.propertyType.DetailsValue
                 mainItem.Tag = tag
-            Case 6
+            Case VSDSupport.TPELayers.REPEAT
                 CategoryLayerValues = frmMain.PropertyGrid.propertyGrid.AddCategory(messages.getMessage("PIRepeatProperties"))
                 CategoryLayerValues.Expanded = True
                 Dim capaRepeat As VSDSupport.RepeatLayer
@@ -643,7 +643,7 @@ Module PropertiesInspector
                 mainItem.Tag = tag
 
                 'Capa de comportamiento
-            Case 4
+            Case VSDSupport.TPELayers.BEHAVIOR
 
                 CategoryLayerValues = frmMain.PropertyGrid.propertyGrid.AddCategory(messages.getMessage("PIBehaviorProperties"))
                 CategoryLayerValues.Expanded = True
@@ -712,7 +712,7 @@ Module PropertiesInspector
 
 
                 'Capa de Sonido
-            Case 5
+            Case VSDSupport.TPELayers.SOUND
 
 
                 CategoryLayerValues = frmMain.PropertyGrid.propertyGrid.AddCategory(messages.getMessage("PISoundProperties"))
@@ -818,7 +818,7 @@ Module PropertiesInspector
 
 
                 'Capa estrella
-            Case 1
+            Case VSDSupport.TPELayers.PARTICLE
                 Dim traceLayer As New VSDSupport.StarLayer
                 ' Star fields go into the layer's own category, so nothing in this method depends
                 ' on category positions.
@@ -1036,7 +1036,7 @@ Module PropertiesInspector
 
                 CategoryLayerValues.Expanded = True
                 'Capa shell
-            Case 2
+            Case VSDSupport.TPELayers.SHELL
                 Dim traceLayer As New VSDSupport.ShellLayer
                 ' Shell fields also go into the layer's own category, with distribution values in
                 ' a separate category added further down.
@@ -1236,7 +1236,7 @@ Module PropertiesInspector
 
 
                 'Capa Patron
-            Case 7
+            Case VSDSupport.TPELayers.PATTERN
                 Dim traceLayer As New VSDSupport.PatternLayer
                 CategoryLayerValues = CategoryLayer
                 CategoryLayerValues.Expanded = True
@@ -1292,7 +1292,7 @@ Module PropertiesInspector
                 mainItem.Tag = tag
 
                 'Capa demora
-            Case 3
+            Case VSDSupport.TPELayers.DELAY
 
                 CategoryLayerValues = CategoryLayer
                 CategoryLayerValues.Expanded = True
@@ -1315,7 +1315,7 @@ Module PropertiesInspector
                 tag.LayerID = layer.ID
                 tag.type = PropertyTag.propertyType.DetailsValue
                 mainItem.Tag = tag
-            Case 6
+            Case VSDSupport.TPELayers.REPEAT
                 CategoryLayerValues = CategoryLayer
                 CategoryLayerValues.Expanded = True
                 Dim capaRepeat As VSDSupport.RepeatLayer
@@ -1335,7 +1335,7 @@ Module PropertiesInspector
                 mainItem.Tag = tag
 
                 'Capa de comportamiento
-            Case 4
+            Case VSDSupport.TPELayers.BEHAVIOR
 
                 CategoryLayerValues = CategoryLayer
                 CategoryLayerValues.Expanded = True
@@ -1395,7 +1395,7 @@ Module PropertiesInspector
                 hijo2.Expanded = True
 
                 'Capa de Sonido
-            Case 5
+            Case VSDSupport.TPELayers.SOUND
 
 
                 CategoryLayerValues = CategoryLayer

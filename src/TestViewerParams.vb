@@ -49,7 +49,6 @@ Module TestViewerParams
                 Return ptv
             Case TestViewerParams.testing.EFFECTLIBRARY
                 Dim h As VSDSupport.Shell
-                h = New VSDSupport.Shell
                 ptv.effectName = frmMain.Library_tree.SelectedNode.Key
                 h = currentLibrary.ShellLibrary.GetShell(ptv.effectName)
                 ' Empty values take the defaults that opening the effect gives (getFromEffect):
@@ -80,7 +79,6 @@ Module TestViewerParams
                 Return ptv
             Case TestViewerParams.testing.PATTERNLIBRARY
                 Dim p As VSDSupport.Pattern
-                p = New VSDSupport.Pattern
                 Dim tmp As String
                 Dim tmp2 As String
                 ptv.effectName = frmMain.Library_tree.SelectedNode.Key
@@ -117,7 +115,6 @@ Module TestViewerParams
                 Dim effectname As String
                 Dim colorstring As String
                 Dim array() As String
-                h = New VSDSupport.Shell
                 Try
                     element = frmMain.UltraGrid1.ActiveCell.Text
                     caliber = CInt(frmMain.UltraGrid1.ActiveRow.Cells("CAL").Text)

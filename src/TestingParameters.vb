@@ -118,7 +118,6 @@ Public Class TestingParameters
         tag = New PropertyTag
         item = category.AddChildItem(XtremePropertyGrid.PropertyItemType.PropertyItemNumber, messages.getMessage("PIDuration"), TestingParams.duration)
         item.Description = messages.getMessage("PIHDuration")
-        tag = New PropertyTag
         tag.prop = "Duration"
         item.Tag = tag
 
