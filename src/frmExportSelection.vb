@@ -58,11 +58,9 @@ Public Class frmExportSelection
 
     Private Sub UltraButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UltraButton1.Click
         Using fbd As New FolderBrowserDialog()
-            Dim r As DialogResult
             fbd.ShowNewFolderButton = True
-            r = fbd.ShowDialog()
             ' Cancelling keeps whatever folder text was already there.
-            If r = DialogResult.OK Then
+            If fbd.ShowDialog() = DialogResult.OK Then
                 destFolder.Text = fbd.SelectedPath
             Else
                 Exit Sub
@@ -91,7 +89,7 @@ Public Class frmExportSelection
                 eD.name = exportList.Items(i).Text
 
                 ' 1 marks an effect and 2 a pattern, matching fxFile.save().
-                If Rb1.Checked Then eD.type = 1 Else eD.type = 2
+                If Rb1.Checked Then eD.type = EffectDescription.EFFECT_TYPE.EFFECTTYPE_EFFECT Else eD.type = EffectDescription.EFFECT_TYPE.EFFECTTYPE_PATTERN
                 ' "Fire:Blue" in folder C:\out gives C:\out\Fire_Blue.fx.
                 file.filename = destFolder.Text & "\" & Path.cleanName(exportList.Items(i).Text) & ".fx"
                 file.save(eD)

@@ -99,9 +99,9 @@ Public Class frm_EmFromLibrary
     End Sub
 
     Private Sub btn_create_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_create.Click
-        Dim isValid As String
-        isValid = checkfields()
-        If isValid = "none" Then
+        Dim checkResult As String
+        checkResult = checkfields()
+        If checkResult = "none" Then
             ' Disabled while writing to block a second click. Every path below re-enables it,
             ' including a file that can't be made in either format.
             btn_create.Enabled = False
@@ -118,8 +118,7 @@ Public Class frm_EmFromLibrary
                 fillEffectsDatabase("510", txt_filename.Text, a_cals, a_durs, g_cals, g_durs, p_cals, p_durs, ProgressBar1)
                 Dim objProc As System.Diagnostics.Process
                 objProc = New System.Diagnostics.Process
-                Dim toolUsed As String = Path.AppPath() & "\dbfix.exe "
-                objProc.StartInfo.FileName = toolUsed
+                objProc.StartInfo.FileName = Path.AppPath() & "\dbfix.exe "
                 objProc.StartInfo.Arguments = txt_filename.Text
                 Try
                     ' Start does not wait, so the button is re-enabled while dbfix may still be
@@ -150,7 +149,7 @@ Public Class frm_EmFromLibrary
             End If
             btn_create.Enabled = True
         Else
-            MsgBox(isValid)
+            MsgBox(checkResult)
         End If
     End Sub
 End Class

@@ -64,12 +64,12 @@ Partial Public Class frm_Main
                         testingParams(i) = e.item.Value
 
                         'Retrieve the equivalent in the other format
-                        ChangedItem = Me.TestingParameters.propertyGrid.FindItem(CStr(messages.getMessage("PIIntColor") & CStr(i)))
+                        ChangedItem = Me.TestingParameters.propertyGrid.FindItem(messages.getMessage("PIIntColor") & CStr(i))
 
                         'Change the value in the int field
                         ChangedItem.Value = TestingParams(i)
 
-                        ChangedItem = Me.TestingParameters.propertyGrid.FindItem(CStr(messages.getMessage("PIHexColor") & CStr(i)))
+                        ChangedItem = Me.TestingParameters.propertyGrid.FindItem(messages.getMessage("PIHexColor") & CStr(i))
 
                         'Change its value
                         ChangedItem.Value = intToHex(testingParams(i))
@@ -186,7 +186,7 @@ Partial Public Class frm_Main
 
     End Sub
 
-#Region "Sort handling"
+#Region "Effects grid handling"
     'This occurs when the user modifies the contents of the data grid
     Private Sub UltraGrid1_AfterRowUpdate(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles UltraGrid1.AfterRowUpdate
         ' Each Update sends every pending change in the data set, not just this row, and
@@ -259,8 +259,8 @@ Partial Public Class frm_Main
     End Sub
 
     Private Function GetNewID() As Integer
-        Dim myComand As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT @@IDENTITY", EffectManagerfile.connection)
-        Return myComand.ExecuteScalar()
+        Dim myCommand As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT @@IDENTITY", EffectManagerfile.connection)
+        Return myCommand.ExecuteScalar()
     End Function
 
     Private Shared Sub OnRowUpdated(ByVal sender As Object, ByVal args As OleDb.OleDbRowUpdatedEventArgs)
@@ -358,7 +358,7 @@ Partial Public Class frm_Main
         ' Every column gets a pin button; the buttons only work because UseFixedHeaders is set
         ' above.
         For cnt = 0 To UltraGrid2.DisplayLayout.Bands(0).Columns.Count - 1
-            UltraGrid2.DisplayLayout.Bands(0).Columns(CInt(cnt)).Header.FixedHeaderIndicator = Infragistics.Win.UltraWinGrid.FixedHeaderIndicator.Button
+            UltraGrid2.DisplayLayout.Bands(0).Columns(cnt).Header.FixedHeaderIndicator = Infragistics.Win.UltraWinGrid.FixedHeaderIndicator.Button
         Next
         ' Immediate scrolling redraws rows while the thumb is dragged instead of waiting for it to
         ' be released.
@@ -405,7 +405,7 @@ Partial Public Class frm_Main
 
         Dim cnt As Integer
         For cnt = 0 To UltraGrid1.DisplayLayout.Bands(0).Columns.Count - 1
-            UltraGrid1.DisplayLayout.Bands(0).Columns(CInt(cnt)).Header.FixedHeaderIndicator = Infragistics.Win.UltraWinGrid.FixedHeaderIndicator.Button
+            UltraGrid1.DisplayLayout.Bands(0).Columns(cnt).Header.FixedHeaderIndicator = Infragistics.Win.UltraWinGrid.FixedHeaderIndicator.Button
         Next
         UltraGrid1.DisplayLayout.ScrollStyle = Infragistics.Win.UltraWinGrid.ScrollStyle.Immediate
         UltraGrid1.DisplayLayout.UseScrollWindow = Infragistics.Win.UltraWinGrid.UseScrollWindow.None

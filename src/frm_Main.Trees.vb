@@ -33,12 +33,12 @@ Partial Public Class frm_Main
 
 
     End Sub
-#Region "Libray welcome menu functions"
+#Region "Tree label edit functions"
 
     Private Sub Library_tree_BeforeLabelEdit(ByVal oNode As PureComponents.TreeView.Node, ByVal e As System.ComponentModel.CancelEventArgs) Handles Library_tree.BeforeLabelEdit
         'Before editing a tree label, we save text of the selected node
         Try
-            TempLabel = CType(Library_tree.SelectedNode, PureComponents.TreeView.Node).Text
+            TempLabel = Library_tree.SelectedNode.Text
             ' The group nodes EFFECTS and PATTERNS can never be renamed.
             If oNode.Key = "EFFECTS" Or oNode.Key = "PATTERNS" Then
                 MsgBox(messages.getMessage("FXGMSG_CannotEditNode"), MsgBoxStyle.Information, messages.getMessage("TitlesError"))
@@ -54,7 +54,7 @@ Partial Public Class frm_Main
 
     Private Sub Library_tree_AfterLabelEdit(ByVal oNode As PureComponents.TreeView.Node) Handles Library_tree.AfterLabelEdit
         Dim shell As Shell
-        Dim patern As Pattern
+        Dim pattern As Pattern
         Try
 
             If Library_tree.SelectedNode.Text = "EFFECTS" Or Library_tree.SelectedNode.Text = "PATTERNS" Or Library_tree.SelectedNode.Text = Library_tree.GetNodeByKey("ROOT").Text Then
@@ -64,10 +64,10 @@ Partial Public Class frm_Main
                 If Library_tree.SelectedNode.Text = Library_tree.GetNodeByKey("ROOT").Text Then
 
                     shell = currentLibrary.ShellLibrary.GetShell(Library_tree.SelectedNode.Text)
-                    patern = currentLibrary.PatternLibrary.GetPattern(Library_tree.SelectedNode.Text)
+                    pattern = currentLibrary.PatternLibrary.GetPattern(Library_tree.SelectedNode.Text)
 
 
-                    If IsNothing(shell) And IsNothing(patern) And Not Library_tree.SelectedNode.Text = "EFFECTS" And Not Library_tree.SelectedNode.Text = "PATTERNS" Then
+                    If IsNothing(shell) And IsNothing(pattern) And Not Library_tree.SelectedNode.Text = "EFFECTS" And Not Library_tree.SelectedNode.Text = "PATTERNS" Then
                         currentLibrary.Name = Library_tree.SelectedNode.Text
                         Library_tree.SelectedNode.Key = Library_tree.SelectedNode.Text
                         ListLibrary()
@@ -86,10 +86,10 @@ Partial Public Class frm_Main
                 If Library_tree.SelectedNode.Text <> TempLabel Then
 
                     shell = currentLibrary.ShellLibrary.GetShell(Library_tree.SelectedNode.Text)
-                    patern = currentLibrary.PatternLibrary.GetPattern(Library_tree.SelectedNode.Text)
+                    pattern = currentLibrary.PatternLibrary.GetPattern(Library_tree.SelectedNode.Text)
 
 
-                    If IsNothing(shell) And IsNothing(patern) Then
+                    If IsNothing(shell) And IsNothing(pattern) Then
                         ' The key becomes the new name, since library nodes are looked up by name.
                         ' The model object is still found under its old name in TempLabel.
                         Library_tree.SelectedNode.Key = Library_tree.SelectedNode.Text
@@ -140,26 +140,25 @@ Partial Public Class frm_Main
             ' Keys are restored before CInt(oNode.Key) is read, because the rest of this branch
             ' looks layers up by those keys.
             RestoreNodesKeys(frmMain.Layers_Tree.Nodes(0))
-            Dim currentShell As Shell = currentLibrary.ShellLibrary.GetShell(currentEffect.Name)
-            Dim layerNode As Layer = currentShell.GetFatherLayer(CInt(oNode.Key))
-            If layerNode.ID = oNode.Parent.Key Then
+            Dim fatherLayer As Layer = currentLibrary.ShellLibrary.GetShell(currentEffect.Name).GetFatherLayer(CInt(oNode.Key))
+            If fatherLayer.ID = oNode.Parent.Key Then
                 Dim i As Integer
                 Dim tempNode As PureComponents.TreeView.Node = oNode.Parent
                 ' The array has Count + 1 slots. The inner loop stops at Length - 2, which equals
                 ' Count - 1, so only filled slots are compared.
-                Dim tempChildrens(layerNode.childrenList.Count) As Layer
-                For i = 0 To layerNode.childrenList.Count - 1
-                    tempChildrens(i) = CType(layerNode.childrenList.Item(i), Layer)
+                Dim oldChildren(fatherLayer.childrenList.Count) As Layer
+                For i = 0 To fatherLayer.childrenList.Count - 1
+                    oldChildren(i) = fatherLayer.childrenList.Item(i)
                 Next
 
                 ' The children are rebuilt in the order the tree now shows them, so a drop under
                 ' the same father only reorders the list.
-                layerNode.childrenList.Clear()
+                fatherLayer.childrenList.Clear()
                 Dim j As Integer
                 For i = 0 To tempNode.Nodes.Count - 1
-                    For j = 0 To tempChildrens.Length - 2
-                        If tempNode.Nodes.Item(i).Key = tempChildrens(j).ID Then
-                            layerNode.childrenList.Add(tempChildrens(j))
+                    For j = 0 To oldChildren.Length - 2
+                        If tempNode.Nodes.Item(i).Key = oldChildren(j).ID Then
+                            fatherLayer.childrenList.Add(oldChildren(j))
                             Exit For
                         End If
                     Next j
@@ -231,12 +230,12 @@ Partial Public Class frm_Main
                 Layers_Tree.SelectedNode.Text = TempLabel
                 Exit Sub
             End If
-            currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)).name = CStr(Layers_Tree.SelectedNode.Text)
+            currentEffect.GetLayer(CInt(Layers_Tree.SelectedNode.Key)).name = Layers_Tree.SelectedNode.Text
             libraryIsModified = True
             If PropertyGrid.propertyGrid.FindItem(messages.getMessage("PILayerName")) Is Nothing Then
                 MsgBox(messages.getMessage("FXGMSGInvalidProperty"), CType(MsgBoxStyle.CRITICAL + MsgBoxStyle.OKOnly, MsgBoxStyle), messages.getMessage("TitlesError"))
             Else
-                PropertyGrid.propertyGrid.FindItem(messages.getMessage("PILayerName")).value = CStr(Layers_Tree.SelectedNode.Text)
+                PropertyGrid.propertyGrid.FindItem(messages.getMessage("PILayerName")).value = Layers_Tree.SelectedNode.Text
             End If
 
         Catch
@@ -252,7 +251,7 @@ Partial Public Class frm_Main
 
             ' TempLabel keeps the label from before the edit, which AfterLabelEdit puts back when
             ' the rename is refused or fails.
-            TempLabel = CType(Layers_Tree.SelectedNode, PureComponents.TreeView.Node).Text
+            TempLabel = Layers_Tree.SelectedNode.Text
             If CDbl(Layers_Tree.SelectedNode.Key) = 0 Then
                 Beep()
             End If
@@ -290,7 +289,6 @@ Partial Public Class frm_Main
    
     Private Sub Library_tree_NodeMouseClick(ByVal e As System.EventArgs, ByVal oNode As PureComponents.TreeView.Node) Handles Library_tree.NodeMouseClick
 
-        Dim propTag As New PropertyTag
 
         ' Clicking a group node changes nothing.
         If oNode.Key = "EFFECTS" Or oNode.Key = "PATTERNS" Then
@@ -327,16 +325,15 @@ Partial Public Class frm_Main
 
         Try
 
-            If CStr(oNode.Parent.Key) = "EFFECTS" Then
-                Dim effectShell As Shell = currentLibrary.ShellLibrary.GetShell(oNode.Key)
-                fillPropertyGridWithEffectData(effectShell)
+            If oNode.Parent.Key = "EFFECTS" Then
+                fillPropertyGridWithEffectData(currentLibrary.ShellLibrary.GetShell(oNode.Key))
                 ' The property grid is filled for every effect, but the preview starts only when
                 ' the effect can play.
                 If CBool(EffectCanPlay(currentLibrary.ShellLibrary.GetShell(oNode.Key))) Then
                     ' Timer1 is off while the player is initialized and started, and is turned
                     ' back on afterwards.
                     Timer1.Enabled = False
-                    TestViewerControl1.InitializePlayer((fillTestViewerParams(TestViewerParams.testing.EFFECTLIBRARY)))
+                    TestViewerControl1.InitializePlayer(fillTestViewerParams(TestViewerParams.testing.EFFECTLIBRARY))
                     producerFrom = TestViewerParams.testing.EFFECTLIBRARY
                     TestViewerControl1.ExecutePlay()
                     Timer1.Enabled = True
@@ -351,7 +348,7 @@ Partial Public Class frm_Main
                 Timer1.Enabled = False
                 currentPattern = currentLibrary.PatternLibrary.GetPattern(frmMain.Library_tree.SelectedNode.Key)
                 producerFrom = TestViewerParams.testing.PATTERNLIBRARY
-                TestViewerControl1.InitializePlayer((fillTestViewerParams(TestViewerParams.testing.PATTERNLIBRARY)))
+                TestViewerControl1.InitializePlayer(fillTestViewerParams(TestViewerParams.testing.PATTERNLIBRARY))
                 TestViewerControl1.ExecutePlay()
                 Timer1.Enabled = True
 
@@ -366,7 +363,7 @@ Partial Public Class frm_Main
 #End Region
     '-------------------------------------------------------------------------------------  LAYERPROPERTIES FUNCTIONS ---------------------------------------------
 
-#Region "Layer properties functions"
+#Region "Grid functions"
 
 
     '-------------------------------------------------------------------------------------  CONTROLS KEY FUNCTIONS ---------------------------------------------
@@ -377,27 +374,26 @@ Partial Public Class frm_Main
         Dim grid As UltraGrid
         grid = CType(sender, UltraGrid)
 
-        ' Key codes: 38 Up, 40 Down, 39 Right, 37 Left, 13 Enter. Left and Right move by tab
-        ' order, so they wrap to the adjacent row at the row ends. After every move the grid
-        ' re-enters edit mode, keeping editing continuous.
+        ' Left and Right move by tab order, so they wrap to the adjacent row at the row ends. After
+        ' every move the grid re-enters edit mode, keeping editing continuous.
         Select Case e.KeyValue
-            Case 38
+            Case Keys.Up
                 grid.PerformAction(UltraGridAction.AboveCell)
                 e.Handled = True
                 grid.PerformAction(UltraGridAction.EnterEditMode)
-            Case 40
+            Case Keys.Down
                 grid.PerformAction(UltraGridAction.BelowCell)
                 e.Handled = True
                 grid.PerformAction(UltraGridAction.EnterEditMode)
-            Case 39
+            Case Keys.Right
                 grid.PerformAction(UltraGridAction.NextCellByTab)
                 e.Handled = True
                 grid.PerformAction(UltraGridAction.EnterEditMode)
-            Case 37
+            Case Keys.Left
                 grid.PerformAction(UltraGridAction.PrevCellByTab)
                 e.Handled = True
                 grid.PerformAction(UltraGridAction.EnterEditMode)
-            Case 13
+            Case Keys.Enter
                 ' Enter commits the row before leaving edit mode, so the value is stored and not
                 ' discarded.
                 grid.PerformAction(UltraGridAction.CommitRow)
@@ -429,9 +425,9 @@ Partial Public Class frm_Main
     Public Function needsUpdate(ByVal e As System.Windows.Forms.KeyEventArgs) As Boolean
         If e.Control Then Return True
         If e.Alt Then Return True
-        ' Ctrl, Alt and F9 (120) pass this filter as well. The shared handler acts only on the
+        ' Ctrl, Alt and F9 pass this filter as well. The shared handler acts only on the
         ' arrow keys and Enter.
-        If e.KeyValue = 38 Or e.KeyValue = 40 Or e.KeyValue = 37 Or e.KeyValue = 39 Or e.KeyValue = 13 Or e.KeyValue = 120 Then Return True
+        If e.KeyValue = Keys.Up Or e.KeyValue = Keys.Down Or e.KeyValue = Keys.Left Or e.KeyValue = Keys.Right Or e.KeyValue = Keys.Enter Or e.KeyValue = Keys.F9 Then Return True
 
         Return False
 
@@ -473,11 +469,11 @@ Partial Public Class frm_Main
                             Try
                                 Proc.Start()
                             Catch ex As Exception
-                                MsgBox(Err.Description, CType(MsgBoxStyle.Critical, MsgBoxStyle), messages.getMessage("TitlesError"))
+                                MsgBox(Err.Description, MsgBoxStyle.Critical, messages.getMessage("TitlesError"))
                             End Try
 
                         Else
-                            MsgBox("Unable to find the specified file", CType(MsgBoxStyle.Critical, MsgBoxStyle), "ERROR")
+                            MsgBox("Unable to find the specified file", MsgBoxStyle.Critical, "ERROR")
                         End If
                     End If
             End Select
@@ -558,7 +554,7 @@ Partial Public Class frm_Main
                 If Not .Cells.Item(i).Column.Key = "NAME" And Not .Cells.Item(i).Column.Key = "ID" AndAlso Not CInt(.Cells.Item(i).Value) = 0 Then
                     sortslength = sortslength + 1
                     ReDim Preserve sorts(sortslength)
-                    sorts(sortslength).Column = CType(.Cells.Item(i).Column.Index, Integer)
+                    sorts(sortslength).Column = .Cells.Item(i).Column.Index
                     sorts(sortslength).Position = CInt(.Cells.Item(i).Text)
                 End If
             Next i

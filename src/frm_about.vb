@@ -9,25 +9,25 @@ Public Class frm_about
     End Sub
 
 
-    Private clear As Double
+    Private opacityLevel As Double
     ''' <summary>
     ''' Steps of 0.01 run on the UI thread without pausing, so the fade's speed depends on the
     ''' machine and input waits until it ends.
     ''' </summary>
     Sub fadeIn()
-        clear = 0
+        opacityLevel = 0
         Do
-            Me.Opacity = clear
-            clear = clear + 0.01
-        Loop Until clear > 1.01
+            Me.Opacity = opacityLevel
+            opacityLevel = opacityLevel + 0.01
+        Loop Until opacityLevel > 1.01
     End Sub
 
     Sub fadeOut()
-        clear = 1
+        opacityLevel = 1
         Do
-            Me.Opacity = clear
-            clear = clear - 0.01
-        Loop Until clear < 0
+            Me.Opacity = opacityLevel
+            opacityLevel = opacityLevel - 0.01
+        Loop Until opacityLevel < 0
         Me.Close()
     End Sub
 
