@@ -88,7 +88,7 @@ Partial Public Class frm_Main
     End Sub
 
     Private Sub Layers_Tree_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Layers_Tree.KeyPress
-        If (e.KeyChar = "&"c) Or (e.KeyChar = "&"c) Or (e.KeyChar = "&"c) Or (e.KeyChar = "&"c) Then
+        If e.KeyChar = "&"c Then
             e.Handled = True
             Exit Sub
         End If
