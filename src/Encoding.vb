@@ -3,10 +3,8 @@ Module encoding
     ''' Returns the text encoded in the given codepage. An unknown codepage makes GetEncoding throw.
     ''' </summary>
     Public Function ConvertToEncoding(ByVal text As String, ByVal codepage As Integer) As Byte()
-        Dim bytes As Byte()
         Dim en As System.Text.Encoding = System.Text.Encoding.GetEncoding(codepage)
-        bytes = en.GetBytes(text)
-        Return bytes
+        Return en.GetBytes(text)
     End Function
     ''' <summary>
     ''' Use the codepage the bytes were produced with, or the text will not round-trip.
